@@ -1,0 +1,67 @@
+Partial Class frmFixedDeposit
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents txtFDReceiptNo As System.Windows.Forms.TextBox
+    Friend WithEvents btnSave As System.Windows.Forms.Button
+    Friend WithEvents btnClose As System.Windows.Forms.Button
+    Friend WithEvents lblFDReeciptNo As System.Windows.Forms.Label
+    Friend WithEvents oMenu As System.Windows.Forms.ToolStrip
+    Friend WithEvents mnuNewDeposit As System.Windows.Forms.ToolStripButton
+    Friend WithEvents mnuCopyFD As System.Windows.Forms.ToolStripButton
+    Friend WithEvents mnuDelete As System.Windows.Forms.ToolStripButton
+    Friend WithEvents optSpecifyDays As System.Windows.Forms.RadioButton
+    Friend WithEvents optSpecifyEndDate As System.Windows.Forms.RadioButton
+    Friend WithEvents pnlFDBasicInfo As System.Windows.Forms.Panel
+    Friend WithEvents lblDays As System.Windows.Forms.Label
+    Friend WithEvents lblMonths As System.Windows.Forms.Label
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents TabControl1 As System.Windows.Forms.TabControl
+    Friend WithEvents tabInterest As System.Windows.Forms.TabPage
+    Friend WithEvents GroupBox3 As System.Windows.Forms.GroupBox
+    Friend WithEvents chkDeductTDS As System.Windows.Forms.CheckBox
+    Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents optAutoCalIntPayDates As System.Windows.Forms.RadioButton
+    Friend WithEvents grpInterestPayable As System.Windows.Forms.GroupBox
+    Friend WithEvents optIntPayableOnMaturity As System.Windows.Forms.RadioButton
+    Friend WithEvents optIntPayableDaily As System.Windows.Forms.RadioButton
+    Friend WithEvents optIntPayableAnnual As System.Windows.Forms.RadioButton
+    Friend WithEvents optIntPayableSixMonthly As System.Windows.Forms.RadioButton
+    Friend WithEvents optIntPayableMonthly As System.Windows.Forms.RadioButton
+    Friend WithEvents optIntPayableQuarterly As System.Windows.Forms.RadioButton
+    Friend WithEvents tabPerosnalDetails As System.Windows.Forms.TabPage
+    Friend WithEvents tabMaturity As System.Windows.Forms.TabPage
+    Friend WithEvents tabOther As System.Windows.Forms.TabPage
+    Friend WithEvents txtWitness As System.Windows.Forms.TextBox
+    Friend WithEvents Label17 As System.Windows.Forms.Label
+    Friend WithEvents txtGuardian As System.Windows.Forms.TextBox
+    Friend WithEvents Label16 As System.Windows.Forms.Label
+    Friend WithEvents txtNominee As System.Windows.Forms.TextBox
+    Friend WithEvents Label15 As System.Windows.Forms.Label
+    Friend WithEvents txtRemarks As System.Windows.Forms.TextBox
+    Friend WithEvents Label22 As System.Windows.Forms.Label
+    Friend WithEvents lblBrnachofCompany As System.Windows.Forms.Label
+    Friend WithEvents txtRenewalAmount As System.Windows.Forms.TextBox
+    Friend WithEvents lblRenewalAmount As System.Windows.Forms.Label
+    Friend WithEvents optRenewFD As System.Windows.Forms.RadioButton
+    Friend WithEvents optCloseFD As System.Windows.Forms.RadioButton
+    Friend WithEvents grpClosure As System.Windows.Forms.GroupBox
+    Friend WithEvents Label27 As System.Windows.Forms.Label
+    Friend WithEvents txtPrematureAmountRcvd As System.Windows.Forms.TextBox
+    Friend WithEvents lblPrematureWithdrawDate As System.Windows.Forms.Label
+    Friend WithEvents optPrematureFD As System.Windows.Forms.RadioButton
+    Friend WithEvents chkCloseFD As System.Windows.Forms.CheckBox
+    Friend WithEvents txtOurFdNo As System.Windows.Forms.TextBox
+    Friend WithEvents lblOurFDNo As System.Windows.Forms.Label
+    Friend WithEvents lblFdImage As System.Windows.Forms.Label
+    Friend WithEvents optCompoundingUserDefinedDates As System.Windows.Forms.RadioButton
+    Friend WithEvents optCompoundingAutoCalcDates As System.Windows.Forms.RadioButton
+    Friend WithEvents dtCompoundDate4 As System.Windows.Forms.DateTimePicker
+    Friend WithEvents dtCompoundDate3 As System.Windows.Forms.DateTimePicker
+    Friend WithEvents dtCompoundDate2 As System.Windows.Forms.DateTimePicker
+    Friend WithEvents dtCompoundDate1 As System.Windows.Forms.DateTimePicker
+    Friend WithEvents grpCompounding As System.Windows.Forms.GroupBox
+    Friend WithEvents optCompoundingNone As System.Windows.Forms.RadioButton
+    Friend WithEvents optCompoundingDaily As System.Windows.Forms.RadioButton
+
+End Class
