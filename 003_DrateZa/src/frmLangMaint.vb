@@ -135,7 +135,7 @@ Public Class frmLangMaint
                     sProgramId = file.Substring(0, Len(file) - 3)
 
 
-                    If System.IO.File.Exists(System.IO.Path.GetFileNameWithoutExtension(sFullPath) + UCase(".lang")) Then
+                    If System.IO.File.Exists(System.IO.Path.ChangeExtension(sFullPath, ".lang")) Then
                         ' Overwriting an already converted file writes version 1.01; a first
                         ' conversion writes 1.0.
                         If MsgBox("File already converted. Do you want to ovewrite it?", MsgBoxStyle.YesNo) = MsgBoxResult.No Then Exit Sub
@@ -490,6 +490,8 @@ Public Class frmLangMaint
         Try
             If TypeOf e.Control Is TextBox Then
                 With CType(e.Control, TextBox)
+                    RemoveHandler .KeyPress, AddressOf txt_KeyPress
+                    RemoveHandler .Leave, AddressOf txt_Leave
                     AddHandler .KeyPress, AddressOf txt_KeyPress
                     AddHandler .Leave, AddressOf txt_Leave
                     .ShortcutsEnabled = False
@@ -505,7 +507,7 @@ Public Class frmLangMaint
 
     Private Sub txt_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
         mbKeyPressed = True
-        mobjLangMaint.ColorSettings.ApplyColor_ForGridCellValueChange(grdLanguage)
+        If mbColorSettings Then mobjLangMaint.ColorSettings.ApplyColor_ForGridCellValueChange(grdLanguage)
     End Sub
 
     Private Sub txt_Leave(ByVal sender As Object, ByVal e As System.EventArgs)
