@@ -410,6 +410,7 @@ Public Class cLogin
                                         If .optWindowsAuth.Checked Then
                                             WriteSettingToConfig(msKeyWindowsAuth, True)
                                         Else
+                                            WriteSettingToConfig(msKeyWindowsAuth, False)
                                             WriteSettingToConfig(msKeySqlServerAuth, True)
                                             WriteSettingToConfig(msKeySQLUserId, msSqlUserId)
                                             sEncryptedPassword = msSqlPassword

@@ -1514,9 +1514,9 @@ Public Class cExcelClass
     Public WriteOnly Property Orientation() As Orientation
         Set(ByVal Value As Orientation)
             Select Case Value
-                Case Orientation.Landscape
+                Case mGlobal.Orientation.xlLandscape
                     miOrientation = Excel.XlPageOrientation.xlLandscape
-                Case Orientation.Portrait
+                Case mGlobal.Orientation.xlPortrait
                     miOrientation = Excel.XlPageOrientation.xlPortrait
             End Select
         End Set
@@ -1953,22 +1953,22 @@ Public Class cExcelClass
             End If
 
             Select Case value
-                Case RangeBorderStyle.xlDash
+                Case mGlobal.RangeBorderStyle.xlDash
                     oRange.Cells.Borders.LineStyle = Excel.XlLineStyle.xlDash
-                Case RangeBorderStyle.xlContinuous
+                Case mGlobal.RangeBorderStyle.xlContinuous
                     oRange.Cells.Borders.LineStyle = Excel.XlLineStyle.xlContinuous
-                Case RangeBorderStyle.xlDot
+                Case mGlobal.RangeBorderStyle.xlDot
                     oRange.Cells.Borders.LineStyle = Excel.XlLineStyle.xlDot
-                Case RangeBorderStyle.xlDashDot
+                Case mGlobal.RangeBorderStyle.xlDashDot
                     oRange.Cells.Borders.LineStyle = Excel.XlLineStyle.xlDashDot
-                Case RangeBorderStyle.xlDouble
+                Case mGlobal.RangeBorderStyle.xlDouble
                     oRange.Cells.Borders.LineStyle = Excel.XlLineStyle.xlDouble
-                Case RangeBorderStyle.xlSlantDashDot
+                Case mGlobal.RangeBorderStyle.xlSlantDastDot
                     oRange.Cells.Borders.LineStyle = Excel.XlLineStyle.xlSlantDashDot
-                Case RangeBorderStyle.xlDashDotDot
+                Case mGlobal.RangeBorderStyle.xlDashDotDot
                     oRange.Cells.Borders.LineStyle = Excel.XlLineStyle.xlDashDotDot
-                Case RangeBorderStyle.xlLineStyle
-                    ' xlLineStyle maps to xlLineStyleNone, which removes the borders.
+                Case mGlobal.RangeBorderStyle.xlStyleNone
+                    ' xlStyleNone maps to xlLineStyleNone, which removes the borders.
                     oRange.Cells.Borders.LineStyle = Excel.XlLineStyle.xlLineStyleNone
             End Select
         End Set
@@ -1980,21 +1980,21 @@ Public Class cExcelClass
     Private Sub SetRangeBorderStyle(ByRef oRange As Excel.Range, ByVal oExcelBorder As Excel.XlBordersIndex, ByRef oRangeBorderStyle As RangeBorderStyle)
 
         Select Case oRangeBorderStyle
-            Case RangeBorderStyle.xlDash
+            Case mGlobal.RangeBorderStyle.xlDash
                 oRange.Cells.Borders(oExcelBorder).LineStyle = Excel.XlLineStyle.xlDash
-            Case RangeBorderStyle.xlContinuous
+            Case mGlobal.RangeBorderStyle.xlContinuous
                 oRange.Cells.Borders(oExcelBorder).LineStyle = Excel.XlLineStyle.xlContinuous
-            Case RangeBorderStyle.xlDot
+            Case mGlobal.RangeBorderStyle.xlDot
                 oRange.Cells.Borders(oExcelBorder).LineStyle = Excel.XlLineStyle.xlDot
-            Case RangeBorderStyle.xlDashDot
+            Case mGlobal.RangeBorderStyle.xlDashDot
                 oRange.Cells.Borders(oExcelBorder).LineStyle = Excel.XlLineStyle.xlDashDot
-            Case RangeBorderStyle.xlDouble
+            Case mGlobal.RangeBorderStyle.xlDouble
                 oRange.Cells.Borders(oExcelBorder).LineStyle = Excel.XlLineStyle.xlDouble
-            Case RangeBorderStyle.xlSlantDashDot
+            Case mGlobal.RangeBorderStyle.xlSlantDastDot
                 oRange.Cells.Borders(oExcelBorder).LineStyle = Excel.XlLineStyle.xlSlantDashDot
-            Case RangeBorderStyle.xlDashDotDot
+            Case mGlobal.RangeBorderStyle.xlDashDotDot
                 oRange.Cells.Borders(oExcelBorder).LineStyle = Excel.XlLineStyle.xlDashDotDot
-            Case RangeBorderStyle.xlLineStyle
+            Case mGlobal.RangeBorderStyle.xlStyleNone
                 oRange.Cells.Borders(oExcelBorder).LineStyle = Excel.XlLineStyle.xlLineStyleNone
         End Select
 
@@ -2003,14 +2003,14 @@ Public Class cExcelClass
     Private Sub SetRangeBorderWeight(ByRef oRange As Excel.Range, ByVal oExcelBorder As Excel.XlBordersIndex, ByVal oRangeBorderWeight As RangeBorderWeight)
 
         Select Case oRangeBorderWeight
-            Case RangeBorderWeight.xlHairline
-                oRange.Cells.Borders(oExcelBorder).Weight = RangeBorderWeight.xlHairline
-            Case RangeBorderWeight.xlMedium
-                oRange.Cells.Borders(oExcelBorder).Weight = RangeBorderWeight.xlMedium
-            Case RangeBorderWeight.xlThin
-                oRange.Cells.Borders(oExcelBorder).Weight = RangeBorderWeight.xlThin
-            Case RangeBorderWeight.xlThick
-                oRange.Cells.Borders(oExcelBorder).Weight = RangeBorderWeight.xlThick
+            Case mGlobal.RangeBorderWeight.xlHairline
+                oRange.Cells.Borders(oExcelBorder).Weight = mGlobal.RangeBorderWeight.xlHairline
+            Case mGlobal.RangeBorderWeight.xlMedium
+                oRange.Cells.Borders(oExcelBorder).Weight = mGlobal.RangeBorderWeight.xlMedium
+            Case mGlobal.RangeBorderWeight.xlThin
+                oRange.Cells.Borders(oExcelBorder).Weight = mGlobal.RangeBorderWeight.xlThin
+            Case mGlobal.RangeBorderWeight.xlThick
+                oRange.Cells.Borders(oExcelBorder).Weight = mGlobal.RangeBorderWeight.xlThick
 
         End Select
     End Sub
@@ -2026,35 +2026,35 @@ Public Class cExcelClass
 
             Select Case value
                 ' Only Weight is set on the chosen edge, and it is always medium.
-                Case RangeBorderIndex.xlEdgeTop
+                Case mGlobal.RangeBorderIndex.xlEdgeTop
                     With oRange.Cells.Borders(Excel.XlBordersIndex.xlEdgeTop)
                         .Weight = Excel.XlBorderWeight.xlMedium
                     End With
-                Case RangeBorderIndex.xlEdgeBottom
+                Case mGlobal.RangeBorderIndex.xlEdgeBottom
                     With oRange.Cells.Borders(Excel.XlBordersIndex.xlEdgeBottom)
                         .Weight = Excel.XlBorderWeight.xlMedium
                     End With
-                Case RangeBorderIndex.xlEdgeLeft
+                Case mGlobal.RangeBorderIndex.xlEdgeLeft
                     With oRange.Cells.Borders(Excel.XlBordersIndex.xlEdgeLeft)
                         .Weight = Excel.XlBorderWeight.xlMedium
                     End With
-                Case RangeBorderIndex.xlEdgeRight
+                Case mGlobal.RangeBorderIndex.xlEdgeRight
                     With oRange.Cells.Borders(Excel.XlBordersIndex.xlEdgeRight)
                         .Weight = Excel.XlBorderWeight.xlMedium
                     End With
-                Case RangeBorderIndex.xlDiagonalDown
+                Case mGlobal.RangeBorderIndex.xlDiagonalDown
                     With oRange.Cells.Borders(Excel.XlBordersIndex.xlDiagonalDown)
                         .Weight = Excel.XlBorderWeight.xlMedium
                     End With
-                Case RangeBorderIndex.xlDiagonalUp
+                Case mGlobal.RangeBorderIndex.xlDiagonalUp
                     With oRange.Cells.Borders(Excel.XlBordersIndex.xlDiagonalUp)
                         .Weight = Excel.XlBorderWeight.xlMedium
                     End With
-                Case RangeBorderIndex.xlInsideHorizontal
+                Case mGlobal.RangeBorderIndex.xlInsideHorizontal
                     With oRange.Cells.Borders(Excel.XlBordersIndex.xlInsideHorizontal)
                         .Weight = Excel.XlBorderWeight.xlMedium
                     End With
-                Case RangeBorderIndex.xlInsideVertical
+                Case mGlobal.RangeBorderIndex.xlInsideVertical
                     With oRange.Cells.Borders(Excel.XlBordersIndex.xlInsideVertical)
                         .Weight = Excel.XlBorderWeight.xlMedium
                     End With
@@ -2071,13 +2071,13 @@ Public Class cExcelClass
             End If
 
             Select Case value
-                Case RangeBorderWeight.xlHairline
+                Case mGlobal.RangeBorderWeight.xlHairline
                     oRange.Cells.Borders.Weight = Excel.XlBorderWeight.xlHairline
-                Case RangeBorderWeight.xlMedium
+                Case mGlobal.RangeBorderWeight.xlMedium
                     oRange.Cells.Borders.Weight = Excel.XlBorderWeight.xlMedium
-                Case RangeBorderWeight.xlThin
+                Case mGlobal.RangeBorderWeight.xlThin
                     oRange.Cells.Borders.Weight = Excel.XlBorderWeight.xlThin
-                Case RangeBorderWeight.xlThick
+                Case mGlobal.RangeBorderWeight.xlThick
                     oRange.Cells.Borders.Weight = Excel.XlBorderWeight.xlThick
 
             End Select
@@ -2093,45 +2093,45 @@ Public Class cExcelClass
             End If
 
             Select Case value
-                Case RangeBorderPattern.xlPatternAutomatic
+                Case mGlobal.RangeBorderPattern.xlPatternAutomatic
                     oRange.Cells.Interior.Pattern = Excel.XlPattern.xlPatternAutomatic
-                Case RangeBorderPattern.xlPatternChecker
+                Case mGlobal.RangeBorderPattern.xlPatternChecker
                     oRange.Cells.Interior.Pattern = Excel.XlPattern.xlPatternChecker
-                Case RangeBorderPattern.xlPatternCrissCross
+                Case mGlobal.RangeBorderPattern.xlPatternCrissCross
                     oRange.Cells.Interior.Pattern = Excel.XlPattern.xlPatternCrissCross
-                Case RangeBorderPattern.xlPatternDown
+                Case mGlobal.RangeBorderPattern.xlPatternDown
                     oRange.Cells.Interior.Pattern = Excel.XlPattern.xlPatternDown
-                Case RangeBorderPattern.xlPatternGray16
+                Case mGlobal.RangeBorderPattern.xlPatternGray16
                     oRange.Cells.Interior.Pattern = Excel.XlPattern.xlPatternGray16
-                Case RangeBorderPattern.xlPatternGray25
+                Case mGlobal.RangeBorderPattern.xlPatternGray25
                     oRange.Cells.Interior.Pattern = Excel.XlPattern.xlPatternGray25
-                Case RangeBorderPattern.xlPatternGray50
+                Case mGlobal.RangeBorderPattern.xlPatternGray50
                     oRange.Cells.Interior.Pattern = Excel.XlPattern.xlPatternGray50
-                Case RangeBorderPattern.xlPatternGray75
+                Case mGlobal.RangeBorderPattern.xlPatternGray75
                     oRange.Cells.Interior.Pattern = Excel.XlPattern.xlPatternGray75
-                Case RangeBorderPattern.xlPatternGray8
+                Case mGlobal.RangeBorderPattern.xlPatternGray8
                     oRange.Cells.Interior.Pattern = Excel.XlPattern.xlPatternGray8
-                Case RangeBorderPattern.xlPatternGrid
+                Case mGlobal.RangeBorderPattern.xlPatternGrid
                     oRange.Cells.Interior.Pattern = Excel.XlPattern.xlPatternGrid
-                Case RangeBorderPattern.xlPatternHorizontal
+                Case mGlobal.RangeBorderPattern.xlPatternHorizontal
                     oRange.Cells.Interior.Pattern = Excel.XlPattern.xlPatternHorizontal
-                Case RangeBorderPattern.xlPatternLightDown
+                Case mGlobal.RangeBorderPattern.xlPatternLightDown
                     oRange.Cells.Interior.Pattern = Excel.XlPattern.xlPatternLightDown
-                Case RangeBorderPattern.xlPatternLightHorizontal
+                Case mGlobal.RangeBorderPattern.xlPatternLightHorizontal
                     oRange.Cells.Interior.Pattern = Excel.XlPattern.xlPatternLightHorizontal
-                Case RangeBorderPattern.xlPatternLightUp
+                Case mGlobal.RangeBorderPattern.xlPatternLightUp
                     oRange.Cells.Interior.Pattern = Excel.XlPattern.xlPatternLightUp
-                Case RangeBorderPattern.xlPatternLightVertical
+                Case mGlobal.RangeBorderPattern.xlPatternLightVertical
                     oRange.Cells.Interior.Pattern = Excel.XlPattern.xlPatternLightVertical
-                Case RangeBorderPattern.xlPatternNone
+                Case mGlobal.RangeBorderPattern.xlPatternNone
                     oRange.Cells.Interior.Pattern = Excel.XlPattern.xlPatternNone
-                Case RangeBorderPattern.xlPatternSemiGray75
+                Case mGlobal.RangeBorderPattern.xlPatternSemiGray75
                     oRange.Cells.Interior.Pattern = Excel.XlPattern.xlPatternSemiGray75
-                Case RangeBorderPattern.xlPatternSolid
+                Case mGlobal.RangeBorderPattern.xlPatternSolid
                     oRange.Cells.Interior.Pattern = Excel.XlPattern.xlPatternSolid
-                Case RangeBorderPattern.xlPatternUp
+                Case mGlobal.RangeBorderPattern.xlPatternUp
                     oRange.Cells.Interior.Pattern = Excel.XlPattern.xlPatternUp
-                Case RangeBorderPattern.xlPatternVertical
+                Case mGlobal.RangeBorderPattern.xlPatternVertical
                     oRange.Cells.Interior.Pattern = Excel.XlPattern.xlPatternVertical
 
             End Select
@@ -2148,11 +2148,11 @@ Public Class cExcelClass
                     oRange = moWorkSheet.Cells(iStartRowIndex, iStartColIndex)
                 End If
                 Select Case Value
-                    Case RangeHzAlignment.xlHzAlignCenter
+                    Case mGlobal.RangeHzAlignment.xlHzCenter
                         oRange.Cells.HorizontalAlignment = Excel.XlHAlign.xlHAlignCenter
-                    Case RangeHzAlignment.xlHzAlignleft
+                    Case mGlobal.RangeHzAlignment.xlHzLeft
                         oRange.Cells.HorizontalAlignment = Excel.XlHAlign.xlHAlignLeft
-                    Case RangeHzAlignment.xlHzAlignRight
+                    Case mGlobal.RangeHzAlignment.xlHzRight
                         oRange.Cells.HorizontalAlignment = Excel.XlHAlign.xlHAlignRight
                 End Select
 
@@ -2173,11 +2173,11 @@ Public Class cExcelClass
                 End If
 
                 Select Case Value
-                    Case RangeVrAlignment.xlVrAlignCenter
+                    Case mGlobal.RangeVrAlignment.xlVrCenter
                         oRange.Cells.VerticalAlignment = Excel.XlVAlign.xlVAlignCenter
-                    Case RangeVrAlignment.xlVrAlignBottom
+                    Case mGlobal.RangeVrAlignment.xlVrBottom
                         oRange.Cells.VerticalAlignment = Excel.XlVAlign.xlVAlignBottom
-                    Case RangeVrAlignment.xlVrAlignTop
+                    Case mGlobal.RangeVrAlignment.xlVrTop
                         oRange.Cells.VerticalAlignment = Excel.XlVAlign.xlVAlignTop
                 End Select
 

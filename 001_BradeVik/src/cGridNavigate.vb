@@ -111,7 +111,7 @@ Public Class cGridNavigate
 
 					iRowIndex += 1
 
-					If iRowIndex <> (.Rows.Count - 1) Then
+					If iRowIndex < .Rows.Count Then
 						.Refresh()
 						.CurrentCell = .Rows(iRowIndex).Cells(0)
 						.Rows(iRowIndex).Selected = True

@@ -29,7 +29,7 @@ Public Class cHandleDateRange
 	Private mdtFinYrEnd As DateTime
 	Private muaDateRanges As DateRanges
 	Private msErrorMessage As String
-	Private moException As cException
+	Private moException As New cException
 
 #End Region
 
@@ -76,11 +76,65 @@ Public Class cHandleDateRange
 	Public WriteOnly Property SelectedDateRange() As DateRanges
 		Set(ByVal Value As DateRanges)
 			muaDateRanges = Value
+			SetDates()
 		End Set
 	End Property
 #End Region
 
 #Region "Methods"
+	''' <summary>
+	''' Sets FromDate and ToDate for the selected range, counted from today. Weeks run from Sunday
+	''' to Saturday; FinacialYear takes FinancialYearStart and FinancialYearEnd; DateRange leaves both
+	''' dates as they are.
+	''' </summary>
+	Private Sub SetDates()
+		Dim dtToday As DateTime = DateTime.Today
+		Dim dtWeekStart As DateTime = dtToday.AddDays(-CInt(dtToday.DayOfWeek))
+		Dim dtMonthStart As New DateTime(dtToday.Year, dtToday.Month, 1)
+		Dim dtQuarterStart As New DateTime(dtToday.Year, GetCurrentQuarterStartMonth(dtToday.Month), 1)
+		Try
+			Select Case muaDateRanges
+				Case DateRanges.Today
+					mdtFromDate = dtToday
+					mdtToDate = dtToday
+				Case DateRanges.Yesterday
+					mdtFromDate = dtToday.AddDays(-1)
+					mdtToDate = mdtFromDate
+				Case DateRanges.ThisWeek
+					mdtFromDate = dtWeekStart
+					mdtToDate = dtWeekStart.AddDays(6)
+				Case DateRanges.NextWeek
+					mdtFromDate = dtWeekStart.AddDays(7)
+					mdtToDate = dtWeekStart.AddDays(13)
+				Case DateRanges.LastWeek
+					mdtFromDate = dtWeekStart.AddDays(-7)
+					mdtToDate = dtWeekStart.AddDays(-1)
+				Case DateRanges.ThisMonth
+					mdtFromDate = dtMonthStart
+					mdtToDate = dtMonthStart.AddMonths(1).AddDays(-1)
+				Case DateRanges.LastMonth
+					mdtFromDate = dtMonthStart.AddMonths(-1)
+					mdtToDate = dtMonthStart.AddDays(-1)
+				Case DateRanges.ThisQuarter
+					mdtFromDate = dtQuarterStart
+					mdtToDate = dtQuarterStart.AddMonths(3).AddDays(-1)
+				Case DateRanges.LastQuarter
+					mdtFromDate = dtQuarterStart.AddMonths(-3)
+					mdtToDate = dtQuarterStart.AddDays(-1)
+				Case DateRanges.ThisYear
+					mdtFromDate = New DateTime(dtToday.Year, 1, 1)
+					mdtToDate = New DateTime(dtToday.Year, 12, 31)
+				Case DateRanges.LastYear
+					mdtFromDate = New DateTime(dtToday.Year - 1, 1, 1)
+					mdtToDate = New DateTime(dtToday.Year - 1, 12, 31)
+				Case DateRanges.FinacialYear
+					mdtFromDate = mdtFinYrStart
+					mdtToDate = mdtFinYrEnd
+			End Select
+		Catch ex As Exception
+			moException.HandleException(ex)
+		End Try
+	End Sub
 	Private Function GetQuarterOfTheMonth(ByVal nMonth As Int32) As Int32
 		Dim iQuarter As Int32 = 0
 		Try

@@ -235,7 +235,6 @@ Public Class cLookup
             ShowLookup = True
             Dim oLookup As frmLookup
             oLookup = moFrmLookup
-            AddHandler moFrmLookup.IndexChanged, AddressOf moFrmLookup_IndexChanged
 
             ' Validation order: the caption comes first, then either the data set or the combo box
             ' items, depending on ShowComboBox.
@@ -374,21 +373,19 @@ Public Class cLookup
 
     ''' <summary>
     ''' The settings are reset before the event is raised so values from the previous lookup do not
-    ''' carry over. Whatever the handlers leave in the fields is applied to the form. If no handler
-    ''' sets them, the form receives an empty caption and no data set.
+    ''' carry over; the data set and icon are kept. Whatever the handlers leave in the fields is
+    ''' applied to the form. If no handler sets them, the form receives an empty caption.
     ''' </summary>
     Private Sub moFrmLookup_IndexChanged(ByVal iSelectedIndex As Integer, ByVal sSelectedText As String) Handles moFrmLookup.IndexChanged
 
         Try
 
-            moDataSet = Nothing
             msCaption = ""
             mbAllowMultiSelect = False
             mbSaveMenu = False
             mbFilterMenu = False
             mbArchiveMenu = False
             mbHelpMenu = False
-            moFormIcon = Nothing
             mbShowSearchMenu = True
 
             RaiseEvent GetChangedIndex(iSelectedIndex, sSelectedText)

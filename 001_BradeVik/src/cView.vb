@@ -59,6 +59,7 @@ Public Class cView
                     .ShowDialog()
 
                 End With
+                ShowView = True
             End If
 
         Catch ex As Exception

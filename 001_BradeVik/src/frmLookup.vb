@@ -846,7 +846,7 @@ Public Class frmLookup
                         If miComboBox_SetDefaultLookupIndex < 0 Or miComboBox_SetDefaultLookupIndex >= cmbLookup.Items.Count Then
                         Else
                             cmbLookup.SelectedIndex = miComboBox_SetDefaultLookupIndex
-                            RaiseEvent IndexChanged(cmbLookup.SelectedIndex, cmbLookup.SelectedText)
+                            RaiseEvent IndexChanged(cmbLookup.SelectedIndex, cmbLookup.Text)
                             SetLookup()
                         End If
 
@@ -1333,7 +1333,7 @@ Public Class frmLookup
             If mbShowComboBox = True Then
                 ' Handlers run before SetLookup. A listener can therefore assign DataSet for the
                 ' chosen entry, and SetLookup then loads it.
-                RaiseEvent IndexChanged(cmbLookup.SelectedIndex, cmbLookup.SelectedText)
+                RaiseEvent IndexChanged(cmbLookup.SelectedIndex, cmbLookup.Text)
                 SetLookup()
             End If
         Catch ex As Exception

@@ -75,7 +75,7 @@ Public Class frmReportSetup
             If cReportSetup.Caption <> "" Then Text = cReportSetup.Caption Else Text = "Report Setup"
             cReportSetup.Caption = Text
             msFormCaption = Text
-            grpHeaderInfo.Text = "User Name"
+            grpUserName.Text = "User Name"
             lblUserName.Text = "User Name"
             grpHeaderInfo.Text = "Header Information"
             lblHeaderInfo.Text = "Header Information"

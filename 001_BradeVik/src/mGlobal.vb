@@ -175,6 +175,8 @@ Public Module mGlobal
         xlVrLeft = 1
         xlVrRight
         xlVrCenter
+        xlVrTop
+        xlVrBottom
     End Enum
 
 #End Region

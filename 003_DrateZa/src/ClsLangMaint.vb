@@ -265,11 +265,8 @@ Public Class ClsLangMaint
         Dim iId As Integer
         If Not IsNumeric(sStr) Then Return sStr
         iId = CInt(sStr)
-        If iId >= 1 AndAlso iId <= miMessageCount AndAlso maiMessageId(iId) = iId Then Return masMessage(iId)
-        For i As Integer = 1 To miMessageCount
-            If maiMessageId(i) = iId Then Return masMessage(i)
-        Next
-        Return ""
+        If iId < 1 OrElse iId > miMessageCount Then Return ""
+        Return masMessage(iId)
     End Function
 
     Public Sub CreateDataTable(ByVal sLangId As String)
@@ -280,7 +277,6 @@ Public Class ClsLangMaint
             .Add("Message", GetType(String)).MaxLength = 80
             .Add("Compare Message", GetType(String))
         End With
-        mFillDataTable.Columns("Message").Unique = True
         mFillDataTable.Columns("Date").ReadOnly = True
     End Sub
 
@@ -301,11 +297,16 @@ Public Class ClsLangMaint
 
     Private Sub ReadMessageLine(ByVal sLine As String)
         Dim asField() As String = sLine.Split(New Char() {ControlChars.Tab}, 3)
+        Dim iId As Integer
         If asField.Length < 3 OrElse Not IsNumeric(asField(0)) Then Exit Sub
-        AddLanguageId()
-        maiMessageId(miMessageCount) = CInt(asField(0))
-        madtDate(miMessageCount) = DateTime.ParseExact(asField(1), msDateFormat, CultureInfo.InvariantCulture)
-        masMessage(miMessageCount) = asField(2)
+        iId = CInt(asField(0))
+        If iId < 1 Then Exit Sub
+        ' The index is the Id: Ids missing from the file become empty messages.
+        Do While miMessageCount < iId
+            AddLanguageId()
+        Loop
+        madtDate(iId) = DateTime.ParseExact(asField(1), msDateFormat, CultureInfo.InvariantCulture)
+        masMessage(iId) = asField(2)
     End Sub
 
     ''' <summary>Reads the old .lng file into the messages; False if it is missing.</summary>
