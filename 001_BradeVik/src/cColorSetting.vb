@@ -698,14 +698,13 @@ Public Class cColorSetting
                 Next
 
                 'save configuration
-                moConfig.Save()
+                If mosetting.AllKeys.Length <> iTotalElements Then moConfig.Save()
 
                 'get latest key to get list of key available
                 'get count of key element in config file
                 iTotalElements = CInt(mosetting.AllKeys.Length)
-                ' The save above runs on every call, even when no key was missing. Each grid
-                ' Apply method calls this function, so applying colours also writes the config
-                ' file.
+                ' The save above runs only when a key was missing: on Mono, saving a configuration
+                ' with no change writes an empty file.
                 sKey = mosetting.AllKeys
                 'inorder to searc for required key sort keys
                 Array.Sort(sKey)

@@ -431,6 +431,9 @@ Public Class frmLookup
                     .DefaultValue = False
                 End With
                 moDataTable.Columns.Add(objCol)
+                ' Binding again shows the new column on Mono, whose grid misses columns added later.
+                grdLookup.DataSource = Nothing
+                grdLookup.DataSource = moDataTable
                 SetGrid()
             Else
                 SetGridForView()
@@ -1388,6 +1391,8 @@ Public Class frmLookup
                     .DataType = Type.GetType("System.Boolean")
                 End With
                 moDataTable.Columns.Add(objCol)
+                grdLookup.DataSource = Nothing
+                grdLookup.DataSource = moDataTable
                 miSelect = moDataTable.Columns.Count - 1
                 ' Select is kept last in the table but displayed first, so the data column indexes
                 ' still match the source table.

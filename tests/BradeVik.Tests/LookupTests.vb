@@ -1,0 +1,72 @@
+Public Class LookupTests
+
+    Private Shared Function NewDataSet() As DataSet
+        Dim ds As New DataSet
+        Dim dt As DataTable = ds.Tables.Add("Items")
+        dt.Columns.Add("Code", GetType(Integer))
+        dt.Columns.Add("Name", GetType(String))
+        dt.Columns.Add("Secret", GetType(String))
+        dt.Rows.Add(1, "Alpha", "x")
+        dt.Rows.Add(2, "Beta", "y")
+        dt.Rows.Add(3, "Gamma", "z")
+        Return ds
+    End Function
+
+    <Fact>
+    Public Sub LookupReturnsTheTickedRowsAndSearchFindsRows()
+        UiThread.Run(
+            Sub()
+                Dim ds As DataSet = NewDataSet()
+                Dim oLookup As New cLookup With {.Caption = "Items", .DataSet = ds, .AllowMultiSelect = True}
+                oLookup(0) = "Secret"
+                Dim sFormCaption As String = ""
+                Dim bHidden As Boolean
+                Dim iFoundRow As Integer = -1
+                Dim oDriver As New FormDriver(Of frmLookup)(
+                    Sub(frm)
+                        sFormCaption = frm.Text
+                        bHidden = Not frm.grdLookup.Columns("Secret").Visible
+                        frm.txtSearch.Text = "3"
+                        iFoundRow = frm.grdLookup.CurrentCell.RowIndex
+                        ds.Tables(0).Rows(0)("Select") = True
+                        ds.Tables(0).Rows(2)("Select") = True
+                        ' As a click on a tick box does: the handler enables Accept.
+                        GetType(frmLookup).GetMethod("grdLookup_CellContentClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm, New Object() {frm.grdLookup, New DataGridViewCellEventArgs(3, 2)})
+                        frm.btnAccept.PerformClick()
+                    End Sub)
+                Assert.True(oLookup.ShowLookup(), oLookup.ErrorMsg)
+                Assert.True(oDriver.Shown, "shown")
+                Assert.Contains("Items", sFormCaption)
+                Assert.True(bHidden, "hidden")
+                Assert.Equal(2, iFoundRow)
+                Dim dtSelected As DataTable = oLookup.SelectedDataSet.Tables(0)
+                Assert.Equal(2, dtSelected.Rows.Count)
+                Assert.Equal("Alpha", dtSelected.Rows(0)("Name"))
+                Assert.Equal("Gamma", dtSelected.Rows(1)("Name"))
+                Assert.False(dtSelected.Columns.Contains("Select"))
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub LookupWithoutCaptionIsRefused()
+        UiThread.Run(
+            Sub()
+                Dim oLookup As New cLookup With {.DataSet = NewDataSet()}
+                Assert.False(oLookup.ShowLookup())
+                Assert.Equal("Lookup caption must not be empty.", oLookup.ErrorMsg)
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ViewShowsTheDataSet()
+        UiThread.Run(
+            Sub()
+                Dim oView As New cView With {.Caption = "View", .Dataset = NewDataSet()}
+                Dim iRows As Integer
+                Dim oDriver As New FormDriver(Of frmLookup)(Sub(frm) iRows = frm.grdLookup.Rows.Cast(Of DataGridViewRow)().Count(Function(r) Not r.IsNewRow))
+                Assert.True(oView.ShowView())
+                Assert.True(oDriver.Shown)
+                Assert.Equal(3, iRows)
+            End Sub)
+    End Sub
+End Class
