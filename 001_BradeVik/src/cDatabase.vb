@@ -375,8 +375,8 @@ Public Class cDatabase
     Public Function Save_To_Database(ByVal oDataTable As DataTable, ByVal sSelectSql As String) As Boolean
         Dim bReturn As Boolean
 
-        Dim oADOAccessUpdCommand As New System.Data.OleDb.OleDbCommand
-        Dim oUpdateAccessCommand As New System.Data.OleDb.OleDbCommand
+        Dim oADOAccessUpdCommand As System.Data.OleDb.OleDbCommand
+        Dim oUpdateAccessCommand As System.Data.OleDb.OleDbCommand
         Dim oDaAccess As OleDbDataAdapter
         Dim oCmdBuilderAccess As OleDbCommandBuilder 'For Access
 

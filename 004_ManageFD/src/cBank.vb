@@ -422,7 +422,7 @@ Public Class cBank
                                 If Not CheckUsedInTransaction(lToBeDeletedBankId) Then ' No Transaction
 
                                     sSql = "DELETE * FROM mst_Bank WHERE BankId = " & lToBeDeletedBankId
-                                    lRecordAffected = oDatabase.ExecuteQuery(mCommonGlobals.CommandType.NonQuery, sSql)
+                                    lRecordAffected = oDatabase.ExecuteQuery(mCommonGlobals.CommandType.ExecuteNonQuery, sSql)
                                     If lRecordAffected > 0 AndAlso oDatabase.ErrorMsg = "" Then
                                         ' bSaved is overwritten for each id, so the return value
                                         ' reflects only the last id processed.

@@ -469,7 +469,7 @@ Public Class cBankBranch
                             If CheckBankBranchExists(lBankBranchId) Then            'Checks Bank branch exists or not
                                 If CheckUsedInTransaction(lBankBranchId) = False Then 'Checks whether given bank branch id is used in transaction or not
                                     sSQL = "DELETE * FROM " & msTblName_BankBranch & " WHERE " & msTblColName_BankBranchId & " = " & lBankBranchId     'Sql statement to delete
-                                    lCount = odatabase.ExecuteQuery(BradeVik.mCommonGlobals.CommandType.eDelete, sSQL)                         'Executes query
+                                    lCount = odatabase.ExecuteQuery(BradeVik.mCommonGlobals.CommandType.ExecuteNonQuery, sSQL)                         'Executes query
                                     ' bReturn is set again for each ID. The value returned
                                     ' reflects the last ID handled.
                                     If lCount > 0 AndAlso odatabase.ErrorMsg = "" Then      'Checks records are deleted or not
@@ -534,7 +534,7 @@ Public Class cBankBranch
             If bDBOpened = True Then
                 ' If the connection cannot be opened, 0 is returned, so numbering of new branches
                 ' starts at 1.
-                lCodeMax = moGlobalGen.CInt1("" & odatabase.ExecuteQuery(BradeVik.mCommonGlobals.CommandType.eSelect, sSQL))
+                lCodeMax = moGlobalGen.CInt1("" & odatabase.ExecuteQuery(BradeVik.mCommonGlobals.CommandType.ExecuteScalar, sSQL))
             End If
         Catch ex As Exception
             mocException.HandleException(ex)

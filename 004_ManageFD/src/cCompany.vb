@@ -467,7 +467,7 @@ Public Class cCompany
                                     ' Each company is deleted with its own statement, so companies
                                     ' deleted before a failure stay deleted.
                                     sSql = "DELETE * FROM mst_Company WHERE CompanyId = " & lCompanyId
-                                    lRowsAffected = oDb.ExecuteQuery(BradeVik.mCommonGlobals.CommandType.Delete, sSql)
+                                    lRowsAffected = oDb.ExecuteQuery(BradeVik.mCommonGlobals.CommandType.ExecuteNonQuery, sSql)
 
                                     If lRowsAffected > 0 AndAlso oDb.ErrorMsg = "" Then
                                         bOKToDelete = True

@@ -1514,7 +1514,7 @@ Public Class cDeposit
             bOpenDbConnection = True
 
             Try
-                ocDatabase.ExecuteQuery(BradeVik.mCommonGlobals.CommandType.TEXT, _
+                ocDatabase.ExecuteQuery(BradeVik.mCommonGlobals.CommandType.ExecuteNonQuery, _
                                                     sDeleteSQL)
                 DeleteDeposit = True
             Catch ex As Exception
@@ -1839,7 +1839,7 @@ Public Class cDeposit
                 sSQLDeleteIntEntries = "DELETE  FROM trn_deposit_intdetails WHERE DepositId = " & _
                                                      mlDepositId
 
-                ocDatabase.ExecuteQuery(BradeVik.mCommonGlobals.CommandType.TEXT, sSQLDeleteIntEntries)
+                ocDatabase.ExecuteQuery(BradeVik.mCommonGlobals.CommandType.ExecuteNonQuery, sSQLDeleteIntEntries)
             End If
 
             sLoadSQL = "SELECT * FROM trn_deposit_intdetails WHERE DepositId = " & _
@@ -1880,7 +1880,7 @@ Public Class cDeposit
                 sLoadSQL = sLoadSQL & " WHERE DepositId = " & _
                                   mlDepositId
 
-                ocDatabase.ExecuteQuery(BradeVik.mCommonGlobals.CommandType.TEXT, sLoadSQL)
+                ocDatabase.ExecuteQuery(BradeVik.mCommonGlobals.CommandType.ExecuteNonQuery, sLoadSQL)
             Catch ex As Exception
                 mocException.HandleException(ex)
             Finally
@@ -1917,7 +1917,7 @@ Public Class cDeposit
             sSQLDeleteIntEntries = sSQLDeleteIntEntries & " AND  InterestDate = #" & dtIntDate & "#"
 
             Try
-                ocDatabase.ExecuteQuery(BradeVik.mCommonGlobals.CommandType.TEXT, sSQLDeleteIntEntries)
+                ocDatabase.ExecuteQuery(BradeVik.mCommonGlobals.CommandType.ExecuteNonQuery, sSQLDeleteIntEntries)
             Catch ex As Exception
                 mocException.HandleException(ex)
             Finally
@@ -2048,6 +2048,52 @@ Public Class cDeposit
         mtblInterestEntries.Columns.Add(ocColumn)
 
     End Sub
+
+    ''' <summary>
+    ''' Fills AccruedInterest_DataTable with the interest that the first holder's deposits earn in the
+    ''' financial year ending dtUpto: one row per deposit, summing its interest entries dated from
+    ''' 1 April of that year to dtUpto. False when the database can't be read.
+    ''' </summary>
+    Public Function CalculateAccruedInterest(ByVal dtUpto As Date, ByVal iDepositorId As Integer) As Boolean
+        Dim ocDatabase As cDatabase = Nothing
+        Dim oCommand As System.Data.OleDb.OleDbCommand
+        Dim oReader As System.Data.OleDb.OleDbDataReader
+        Dim sSQL As String
+        Dim bCalculated As Boolean = False
+
+        MakeAccruedInterestTable()
+        InitializaDatabase(ocDatabase)
+        If ocDatabase.OpenConnection() = False Then
+            MsgBox("The database can't be opened. " & ocDatabase.ErrorMsg, MsgBoxStyle.Exclamation, gsMessageBox_Title)
+            Return False
+        End If
+
+        sSQL = "SELECT c.CompanyName, d.OurFDNo, d.DepositStartDate, SUM(i.NetInterestAmount), d.DepositAmount, d.InterestRate, SUM(i.TDSAmount)"
+        sSQL = sSQL & " FROM ((trn_deposit AS d INNER JOIN trn_deposit_intdetails AS i ON d.DepositId = i.DepositId)"
+        sSQL = sSQL & " INNER JOIN mst_companybranch AS b ON d.CompanyBranchId = b.CompanyBranchId)"
+        sSQL = sSQL & " INNER JOIN mst_Company AS c ON b.CompanyId = c.CompanyId"
+        sSQL = sSQL & " WHERE d.First_DepositorId = ? AND i.InterestDate >= ? AND i.InterestDate <= ?"
+        sSQL = sSQL & " GROUP BY c.CompanyName, d.OurFDNo, d.DepositStartDate, d.DepositAmount, d.InterestRate"
+        sSQL = sSQL & " ORDER BY d.DepositStartDate"
+        Try
+            oCommand = New System.Data.OleDb.OleDbCommand(sSQL, ocDatabase.AccessConnection)
+            oCommand.Parameters.Add("DepositorId", System.Data.OleDb.OleDbType.Integer).Value = iDepositorId
+            oCommand.Parameters.Add("FromDate", System.Data.OleDb.OleDbType.Date).Value = New Date(GetFinanicialYearEndDate(dtUpto).Year - 1, 4, 1)
+            oCommand.Parameters.Add("UptoDate", System.Data.OleDb.OleDbType.Date).Value = dtUpto
+            oReader = oCommand.ExecuteReader()
+            Do While oReader.Read()
+                mtblAccruedInterestTable.Rows.Add(oReader(0), oReader(1), oReader(2), moGlobalGen.CSng1("" & oReader(3)), _
+                                                  oReader(4), oReader(5), moGlobalGen.CSng1("" & oReader(6)))
+            Loop
+            oReader.Close()
+            bCalculated = True
+        Catch ex As Exception
+            mocException.HandleException(ex)
+        Finally
+            ocDatabase.CloseConnection()
+        End Try
+        Return bCalculated
+    End Function
 
     Private Sub MakeAccruedInterestTable()
 
@@ -2250,7 +2296,7 @@ Public Class cDeposit
             bOpenDbConnection = True
 
             Try
-                ocDatabase.ExecuteQuery(BradeVik.mCommonGlobals.CommandType.TEXT, _
+                ocDatabase.ExecuteQuery(BradeVik.mCommonGlobals.CommandType.ExecuteNonQuery, _
                                                     sSQLDeleteIntEntries)
                 DeleteInterest = True
             Catch ex As Exception

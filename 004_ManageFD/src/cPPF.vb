@@ -420,7 +420,7 @@ Public Class cPPF
             InitializaDatabase(oDatabase)
 
             If (oDatabase.OpenConnection) = True Then
-                oDatabase.ExecuteQuery(mCommonGlobals.CommandType.Text, lsql)
+                oDatabase.ExecuteQuery(mCommonGlobals.CommandType.ExecuteNonQuery, lsql)
 
                 oDatabase.CloseConnection()
             End If
@@ -442,7 +442,7 @@ Public Class cPPF
             InitializaDatabase(oDatabase)
 
             If (oDatabase.OpenConnection) = True Then
-                oDatabase.ExecuteQuery(mCommonGlobals.CommandType.Text, lsql)
+                oDatabase.ExecuteQuery(mCommonGlobals.CommandType.ExecuteNonQuery, lsql)
 
                 oDatabase.CloseConnection()
             End If

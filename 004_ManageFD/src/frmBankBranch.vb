@@ -731,7 +731,7 @@ Public Class frmBankBranch
                     iCounter = iCounter + 1
 
                     iSelectedRow = grdBankBranch.SelectedRows(iIndex).Index
-                    mocBankBranch(iCounter) = mocGlobalGen.CInt1(Convert.ToString(grdBankBranch.Rows(iSelectedRow).Cells(0).Value))
+                    mocBankBranch.BankBranchIdsToDelete(iCounter) = mocGlobalGen.CInt1(Convert.ToString(grdBankBranch.Rows(iSelectedRow).Cells(0).Value))
 
                 Next
 
@@ -1086,7 +1086,7 @@ Public Class frmBankBranch
                 ' delete call.
                 If lCode > 0 Then
                     ' The id goes in slot 1 of mocBankBranch, so each call deletes one branch.
-                    mocBankBranch(1) = lCode
+                    mocBankBranch.BankBranchIdsToDelete(1) = lCode
                     If DeleteBankBranch() Then
                         ChangesDone(False)
                     Else

@@ -684,7 +684,7 @@ Public Class frmBanks
                 For j = 0 To grdBanks.SelectedRows.Count - 1
                     i = i + 1
                     iIndex = grdBanks.SelectedRows(j).Index
-                    mocBank.Item(i) = mocGlobalGen.CLng1(Convert.ToString(grdBanks.Rows(iIndex).Cells(miTblCol_BankId).Value))
+                    mocBank.BankIdsToDelete(i) = mocGlobalGen.CLng1(Convert.ToString(grdBanks.Rows(iIndex).Cells(miTblCol_BankId).Value))
 
                 Next
                 sMsg = "Are you sure you want to delete selected Bank(s)?"
@@ -848,7 +848,7 @@ Public Class frmBanks
                 ' Item(1). If that fails, or the bank is refused, the grid removal is cancelled so
                 ' the row stays visible.
                 If lBankId > 0 Then
-                    mocBank.Item(1) = lBankId
+                    mocBank.BankIdsToDelete(1) = lBankId
                     If DeleteBank() Then
                         Call ChangesDone(False)
                     Else

@@ -758,7 +758,7 @@ Public Class frmCompany
                     iIndex = grdCompany.SelectedRows(icount).Index
                     ' Selected ids go into Item from index 1 upward, one for each row; two rows
                     ' fill Item(1) and Item(2).
-                    mocCompany.Item(iInitParameter) = mocGlobalGen.CLng(Convert.ToString(grdCompany.Rows(iIndex).Cells(0).Value))
+                    mocCompany.CompanyIdsToDelete(iInitParameter) = mocGlobalGen.CLng1(Convert.ToString(grdCompany.Rows(iIndex).Cells(0).Value))
 
                 Next
 
@@ -1118,7 +1118,7 @@ Public Class frmCompany
             If moDialogResult = Windows.Forms.DialogResult.Yes Then
 
                 lCountryId = 0
-                lCountryId = mocGlobalGen.CLng(Convert.ToString(grdCompany.Rows(e.Row.Index).Cells(0).Value))
+                lCountryId = mocGlobalGen.CLng1(Convert.ToString(grdCompany.Rows(e.Row.Index).Cells(0).Value))
                 miSelectedRowsToDelete = miSelectedRowsToDelete - 1
 
                 ' Only a positive id is passed to DeleteCompany. A row without one is simply
@@ -1126,7 +1126,7 @@ Public Class frmCompany
                 If lCountryId > 0 Then
                     ' A single id goes in Item(1). mnuDelete_Click fills Item from 1 upward when
                     ' several companies are deleted together.
-                    mocCompany.Item(1) = lCountryId
+                    mocCompany.CompanyIdsToDelete(1) = lCountryId
 
                     If DeleteCompany() Then
                         Me.ChangesDone(False)

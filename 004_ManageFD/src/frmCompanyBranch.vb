@@ -724,7 +724,7 @@ Public Class frmCompanyBranch
                     iTotalRowsSelected += 1
                     iCurrentSelectedRowIndex = grdCompanyBranch.SelectedRows.Item(iGrdRowCtr).Index
                     ' Ids go into mocCompanyBranch slots 1 to n, one per selected row.
-                    mocCompanyBranch(iTotalRowsSelected) = mocGlobalGen.CInt1(grdCompanyBranch.Rows(iCurrentSelectedRowIndex).Cells(0).Value)
+                    mocCompanyBranch.CompanyBranchIdsToDelete(iTotalRowsSelected) = mocGlobalGen.CInt1(grdCompanyBranch.Rows(iCurrentSelectedRowIndex).Cells(0).Value)
                 Next
                 sMsg = "Are you sure you want to delete selected Company Branch(es)?:"
                 dr = MessageBox.Show(sMsg, Application.ProductName, MessageBoxButtons.YesNo, MessageBoxIcon.Question)
@@ -1073,7 +1073,7 @@ Public Class frmCompanyBranch
                 ' Rows without a positive id leave the grid without a call to DeleteCompanyBranch.
                 If lGrdRowIndex > 0 Then
                     ' Each stored row is deleted at once, one id per event, in slot 1.
-                    mocCompanyBranch(1) = lGrdRowIndex
+                    mocCompanyBranch.CompanyBranchIdsToDelete(1) = lGrdRowIndex
                     If Me.DeleteCompanyBranch Then
                         ChangesDone(False)
                     Else
