@@ -687,11 +687,11 @@ Public Class frmRptInterest
                 ' at once because the Show Data button is hidden in these modes.
                 dtFromDate.Checked = True
                 dtToDate.Checked = True
-                dtFromDate.Text = Now.Date
+                dtFromDate.Value = Now.Date
                 If miReportMode = ReportMode_Opt.Maturity_Weekly Then
-                    dtToDate.Text = Now.Date.AddDays(7)
+                    dtToDate.Value = Now.Date.AddDays(7)
                 Else
-                    dtToDate.Text = Now.Date.AddMonths(1)
+                    dtToDate.Value = Now.Date.AddMonths(1)
                 End If
 
                 ShowData()

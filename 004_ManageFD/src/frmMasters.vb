@@ -540,6 +540,10 @@ Public Class frmMasters
                 End Select
                 moRateDataTable = ocDatabase.GetDataTableUsingDataReader(msSql, "RateTable")
                 ocDatabase.CloseConnection()
+            Else
+                MsgBox("The database can't be opened. " & ocDatabase.ErrorMsg, MsgBoxStyle.Exclamation, gsMessageBox_Title)
+                btnAccept.Enabled = False
+                Exit Sub
             End If
             grdMasters.DataSource = moRateDataTable
             CenterToScreen()
