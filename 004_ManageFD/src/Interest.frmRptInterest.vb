@@ -117,6 +117,8 @@ Public Class frmRptInterest
                             'ColumnTotalInterestAndMaturity
                             ordNew(moReportDataTable.Columns.Count - 1) = mocGlobalGen.CDbl1("" & odr.item(0)) + _
                             mocGlobalGen.CDbl1("" & ordNew(0))
+                            ordNew(1) = odr(1)
+                            moReportDataTable.Rows.Add(ordNew)
                         End If
                     Next
                     ' Marks the merged rows as unchanged.

@@ -5,7 +5,7 @@ Public Class cAgent
     Private moDatatable_Agents As DataTable
     Private msErrorMsg As String
     Private miAgentIdToGet As Integer
-    Private mocException As BradeVik.cException
+    Private mocException As New BradeVik.cException
 
     ReadOnly Property Datatable_Agents() As DataTable
         Get

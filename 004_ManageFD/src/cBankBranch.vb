@@ -307,7 +307,7 @@ Public Class cBankBranch
                                     'Auto Generate Bank Code 
                                     sMaxBankBranchCode = sMaxBankBranchCode + 1
                                     lBankBranchId = sMaxBankBranchCode
-                                    oDataRow.Item(msTblColName_BankId) = lBankBranchId
+                                    oDataRow.Item(msTblColName_BankBranchId) = lBankBranchId
                                 End If
                                 bValidated = True
 

@@ -349,7 +349,7 @@ Public Class cCalcInterest
 
                     If msIsTDSDeducted = "Yes" Then
                         tmplnInterestRate = mGlobal.GetTDSRate(End_Date)
-                        lnTDSAmount = lnInterestAmount * tmplnInterestRate * (tmpNoOfDays / 365)
+                        lnTDSAmount = lnInterestAmount * tmplnInterestRate / 100
                         orow("TDSAmount") = moGlobalGen.CSng1(orow("TDSAmount")) + lnTDSAmount
                         orow("GrossInterestAmount") = moGlobalGen.CSng1(orow("GrossInterestAmount")) + lnInterestAmount
                         orow("TDSRate") = tmplnInterestRate

@@ -1499,6 +1499,7 @@ Public Class cDeposit
     End Function
 
     Public Function DeleteDeposit() As Boolean
+        Dim oCommand As System.Data.OleDb.OleDbCommand
         Dim bOpenDbConnection As Boolean
         Dim sDeleteSQL As String
         Dim ocDatabase As cDatabase
@@ -1514,6 +1515,10 @@ Public Class cDeposit
             bOpenDbConnection = True
 
             Try
+                ' The deposit's interest details go first, as the delete prompt promises.
+                oCommand = New System.Data.OleDb.OleDbCommand("DELETE FROM trn_deposit_intdetails WHERE DepositId IN (SELECT DepositId FROM trn_deposit WHERE OurFDNo = ?)", ocDatabase.AccessConnection)
+                oCommand.Parameters.AddWithValue("OurFDNo", msOurFDNoToGet)
+                oCommand.ExecuteNonQuery()
                 ocDatabase.ExecuteQuery(BradeVik.mCommonGlobals.CommandType.ExecuteNonQuery, _
                                                     sDeleteSQL)
                 DeleteDeposit = True
@@ -1568,6 +1573,7 @@ Public Class cDeposit
                 mdtCalc_DepositEndDate = mdtDepositStartDate.AddYears(CInt(mnNoOfYears))
                 mdtCalc_DepositEndDate = mdtCalc_DepositEndDate.AddMonths(miNoOfMonths)
                 mdtCalc_DepositEndDate = mdtCalc_DepositEndDate.AddDays(miNoOfDays)
+                nNumberofDays = mdtCalc_DepositEndDate.ToOADate() - mdtDepositStartDate.ToOADate
 
                 nTotalYears = miNoOfDays / 365 + miNoOfMonths / 12 + mnNoOfYears
                 nTotalMonths = miNoOfDays / 365 * 12 + miNoOfMonths + mnNoOfYears * 12
@@ -1868,6 +1874,7 @@ Public Class cDeposit
                             orowresult("NetInterestAmount") = osvr_rows(0).Item("NetInterestAmount")
                             orowresult("InterestStartDate") = osvr_rows(0).Item("InterestStartDate")
                         End If
+                        orowTest = orowresult
                     Next
                 End If
                 blnSaved = ocDatabase.Save_To_Database(oDepositInterest_DataTable, sLoadSQL)
@@ -1918,6 +1925,7 @@ Public Class cDeposit
 
             Try
                 ocDatabase.ExecuteQuery(BradeVik.mCommonGlobals.CommandType.ExecuteNonQuery, sSQLDeleteIntEntries)
+                blnSaved = (ocDatabase.ErrorMsg = "")
             Catch ex As Exception
                 mocException.HandleException(ex)
             Finally
@@ -2270,7 +2278,7 @@ Public Class cDeposit
 
             If dtTempDate < mdtCalc_DepositEndDate Then
                 iTotalEntries = iTotalEntries + 1
-                ocMonthEndDatesCollection.Add(mdtDepositEndDate)
+                ocMonthEndDatesCollection.Add(mdtCalc_DepositEndDate)
             End If
             GetAllMonthEndDates = ocMonthEndDatesCollection
 

@@ -13,7 +13,7 @@ Public Class cDepositor
     Private msErrorMsg As String
     Private miDepositorIdToGet As Integer
 
-    Private mocException As cException
+    Private mocException As New cException
 
     Public ReadOnly Property Datatable_Depositors() As DataTable
         Get

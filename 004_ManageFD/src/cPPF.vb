@@ -7,7 +7,7 @@ Public Class cPPF
     Private mdtCalc_PPF As DataTable
     Private msErrorMsg As String
     Private miPPFIdToGet As Integer
-    Private mocException As cException
+    Private mocException As New cException
 
     'Calc PPF entry members
     Private miPPFId As Integer

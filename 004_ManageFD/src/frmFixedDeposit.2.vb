@@ -52,7 +52,8 @@ Partial Public Class frmFixedDeposit
             If mbChangesDone = True Then
                 rsp = System.Windows.Forms.MessageBox.Show(sMsg, gsMessageBox_Title, MessageBoxButtons.YesNoCancel, MessageBoxIcon.Question)
                 If rsp = Windows.Forms.DialogResult.Yes Then
-                    Dim blnNext As Boolean = SaveDeposit()
+                    ' A new deposit is saved only within the trial limit, as btnSave does.
+                    Dim blnNext As Boolean = (msFdFormMode <> FDMode_UI.CreateFD OrElse AllowSaveForTrialVersion("D")) AndAlso SaveDeposit()
                     If blnNext = True Then
                     Else
                         e.Cancel = True
@@ -178,9 +179,9 @@ Partial Public Class frmFixedDeposit
             txtOurFdNo.Visible = False
             txtFDReceiptNo.Visible = False
             TabControl1.TabPages.RemoveAt(1) 'FDDETAILS
-            ' This index counts after the page at 1 is gone, so it removes the page that was at
-            ' index 3 in the designer layout.
-            TabControl1.TabPages.RemoveAt(2)    'CALC INT DETAILS
+            ' This index counts after the page at 1 is gone: the page that was at index 2 in the
+            ' designer layout.
+            TabControl1.TabPages.RemoveAt(1)    'CALC INT DETAILS
             oMenu.Visible = False
             pnlFDBasicInfo.Enabled = False
             Me.Text = "Reopen Fixed Deposit"

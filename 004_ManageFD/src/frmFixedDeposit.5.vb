@@ -349,6 +349,8 @@ Partial Public Class frmFixedDeposit
             ' The premature amount is cleared when closure is unticked. SaveDeposit reads it only
             ' while the box is ticked.
             txtPrematureAmountRcvd.Text = ""
+            ' Unticking the closure of a reopened deposit makes it open again.
+            If msFdFormMode = FDMode_UI.ReopenFD Then txtFdStatus.Text = "O"
         End If
         mbChangesDone = True
     End Sub

@@ -320,8 +320,10 @@ Public Class frmPPFTran
 
     Private Sub ClearScreen()
 
+        ' A new or cancelled entry must not save over the one selected before.
+        mlPPFId = 0
         txtDepositAmount.Text = ""
-        dtTransactionDate.Text = Now.Date
+        dtTransactionDate.Value = Now.Date
         cmbFirstHolder.SelectedIndex = -1
 
         optDeposit.Checked = True
