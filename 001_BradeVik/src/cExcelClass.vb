@@ -609,8 +609,8 @@ Public Class cExcelClass
                         iCurrentTableRowIndex = iCurrentTableRowIndex + 1
                     Next
 
-                    If oDataTable.Columns.Count > iAlphabetCnt Then
-                        sCalcString = sAlphabets.Substring(((oDataTable.Columns.Count - 1) \ iAlphabetCnt) - 1, 1)
+                    If oDataTable.Columns.Count >= iAlphabetCnt Then
+                        sCalcString = sAlphabets.Substring((oDataTable.Columns.Count \ iAlphabetCnt) - 1, 1)
                     End If
 
                     sCalcString = sCalcString & sAlphabets.Substring(oDataTable.Columns.Count Mod iAlphabetCnt, 1)
@@ -645,7 +645,7 @@ Public Class cExcelClass
                     arrData = Nothing
                     sCalcString = ""
 
-                    iStartRowIndex = oDataTable.Rows.Count + 1
+                    iStartRowIndex = iStartRowIndex + oDataTable.Rows.Count + 1
 
                     If bPrintColumnName Then
                         iStartRowIndex = iStartRowIndex + 1

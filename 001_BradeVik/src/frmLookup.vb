@@ -1570,7 +1570,7 @@ Public Class frmLookup
 
                     .RangeBold(1, 1, miColForMerge, miColCount) = True
 
-                    .RangeWrapText(1, 1, 1, miRowForMerge + 1) = True
+                    .RangeWrapText(1, 1, miRowForMerge + 1, miColCount) = True
 
                     .RangeBorderStyle(miRowForMerge, 1, miColForMerge, miColCount) = mGlobal.RangeBorderStyle.xlContinuous
 
