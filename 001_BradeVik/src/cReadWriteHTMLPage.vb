@@ -112,6 +112,7 @@ Public Class cReadWriteHTMLPage
                                         WriteLog()
                                     End If
                                 Next
+                                ReadINISettings = True
                             Else
                                 msErrorMsg = "Please set INI keys to read."
                                 WriteLog()
@@ -232,6 +233,7 @@ Public Class cReadWriteHTMLPage
                     End If
                 End If
             Next
+            WriteDataToHTMLPage = True
         Catch exp As Exception
             WriteDataToHTMLPage = False
             moException.HandleException(exp)
