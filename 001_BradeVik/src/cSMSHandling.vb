@@ -351,7 +351,8 @@ Public Class cSMSHandling
 
         Try
 
-            If msReceipientNo.Length > 0 Then
+            ' Slot 0 is always there and empty, so a list with recipients is longer than one.
+            If msReceipientNo.Length > 1 Then
                 For miCount = 0 To msReceipientNo.Length - 1
                     If msReceipientNo(miCount) IsNot Nothing Then
                         If msReceipientNo(miCount).Trim <> "" Then
@@ -407,9 +408,8 @@ Public Class cSMSHandling
                 End If
 
 
-                ' The text is trimmed and appended as is, without URL encoding, so characters such
-                ' as & or # reach the gateway unescaped.
-                sFinalURL = sFinalURL & "&" & msSMSText_Parameter & "=" & msSMSText.Trim
+                ' The text is trimmed and URL-encoded, so characters such as & or # reach the gateway.
+                sFinalURL = sFinalURL & "&" & msSMSText_Parameter & "=" & Uri.EscapeDataString(msSMSText.Trim)
 
                 'Set response type
                 sFinalURL = sFinalURL & "&" & msResponseType_Parameter & "=" & muResponseType
@@ -429,8 +429,7 @@ Public Class cSMSHandling
 
     ''' <summary>
     ''' Checks run in order, and the first failure sets SMSErrorType and ErrorMessage; whitespace
-    ''' counts as blank. An application type of 0 is reported with the BlankUserID type but its own
-    ''' message.
+    ''' counts as blank. An application type of 0 is reported as BlankApplicationType.
     ''' </summary>
     Private Function ValidateData() As Boolean
         Dim bReturn As Boolean = False
@@ -465,7 +464,7 @@ Public Class cSMSHandling
                     msErrorMessage = "User ID should not be blank."
                 End If
             Else
-                muErrorType = ErrorType.BlankUserID
+                muErrorType = ErrorType.BlankApplicationType
                 'Add message that applicatio type is undefned
                 msErrorMessage = "Application type is not defined."
             End If
