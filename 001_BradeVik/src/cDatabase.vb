@@ -1464,8 +1464,8 @@ Public Class cDatabase
                     moMySQLConnection = New MySqlClient.MySqlConnection
                     moMySQLConnection.ConnectionString = sConnectionString
                     moMySQLConnection.Open()
-                    bReturn = True
                 End If
+                bReturn = True
             End If
 
             mbConnectionOpen = True
@@ -1473,7 +1473,7 @@ Public Class cDatabase
             bReturn = False
             mbConnectionOpen = False
             msErrorMsg = oEx.Message
-            msErrorMsg = "Error occurred in OpenConnection"
+            msErrorMsg = "Error occurred in OpenConnection: " & msErrorMsg
             If moException.WriteToLog Then
                 msErrorMsg = msErrorMsg & " See log file for details"
             End If
