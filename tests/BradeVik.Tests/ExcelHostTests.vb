@@ -1,3 +1,4 @@
+Imports System.Drawing
 Imports System.IO
 
 ''' <summary>The Excel jobs, run on the Excel stand-in under stubs/.</summary>
@@ -60,6 +61,43 @@ Public Class ExcelHostTests
                 Dim oSheets As New cExcelClass
                 Assert.True(oSheets.GetVisibleSheetNames(sFile))
                 Assert.Equal(Path.GetFileNameWithoutExtension(sFile), oSheets.SheetNamesTable.Rows(0)("TableName"))
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub RangesArraysAndPageSetup()
+        UiThread.Run(
+            Sub()
+                Dim oExcel As New cExcelClass
+                Assert.True(oExcel.InitExcel())
+                oExcel.RangeValue = "Heading"
+                oExcel.AddRange(1, 1, 1, 3)
+                Dim aoData(1, 2) As Object
+                aoData(0, 0) = "A" : aoData(0, 1) = "B" : aoData(0, 2) = "C"
+                aoData(1, 0) = 1 : aoData(1, 1) = 2 : aoData(1, 2) = 3
+                oExcel.SendDataToExcel(aoData, 3, 1)
+                oExcel.RangeBold(3, 1, 3, 3) = True
+                oExcel.RangeBorderStyle(3, 1, 4, 3) = mGlobal.RangeBorderStyle.xlDash
+                oExcel.RangeHzAlignment(4, 1, 4, 3) = mGlobal.RangeHzAlignment.xlHzRight
+                oExcel.RangeVrAlignment(4, 1) = mGlobal.RangeVrAlignment.xlVrTop
+                oExcel.RangeBackColor(3, 1, 3, 3) = Color.Yellow
+                oExcel.Orientation = mGlobal.Orientation.xlLandscape
+                oExcel.SheetName = "Deposits"
+                Dim oSheet As Microsoft.Office.Interop.Excel.Worksheet = oExcel.ExcelWorksheet
+                Assert.Equal("Heading", oSheet.Cells(1, 1).Value)
+                Assert.Equal("B", oSheet.Cells(3, 2).Value)
+                Assert.Equal(3, oSheet.Cells(4, 3).Value)
+                Assert.Equal(True, oSheet.Cells(3, 2).Font.Bold)
+                Assert.Equal(Microsoft.Office.Interop.Excel.XlLineStyle.xlDash, oSheet.Cells(4, 3).Borders.LineStyle)
+                Assert.Equal(Microsoft.Office.Interop.Excel.XlHAlign.xlHAlignRight, oSheet.Cells(4, 2).HorizontalAlignment)
+                Assert.Equal(Microsoft.Office.Interop.Excel.XlVAlign.xlVAlignTop, oSheet.Cells(4, 1).VerticalAlignment)
+                Assert.Equal(ColorTranslator.ToOle(Color.Yellow), oSheet.Cells(3, 3).Interior.Color)
+                Assert.True(oExcel.ShowPreview())
+                Assert.Equal(Microsoft.Office.Interop.Excel.XlPageOrientation.xlLandscape, oSheet.PageSetup.Orientation)
+                Assert.Equal("Deposits", oSheet.Name)
+                Assert.True(oExcel.PrintExcelReport())
+                oExcel.EndExcel()
+                Assert.Null(oExcel.ExcelObject)
             End Sub)
     End Sub
 End Class
