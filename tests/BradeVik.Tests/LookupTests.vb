@@ -63,10 +63,18 @@ Public Class LookupTests
             Sub()
                 Dim oView As New cView With {.Caption = "View", .Dataset = NewDataSet()}
                 Dim iRows As Integer
-                Dim oDriver As New FormDriver(Of frmLookup)(Sub(frm) iRows = frm.grdLookup.Rows.Cast(Of DataGridViewRow)().Count(Function(r) Not r.IsNewRow))
+                Dim sStatus As String = ""
+                Dim oDriver As New FormDriver(Of frmLookup)(
+                    Sub(frm)
+                        iRows = frm.grdLookup.Rows.Cast(Of DataGridViewRow)().Count(Function(r) Not r.IsNewRow)
+                        ' Accept in a view exports the rows to Excel (the stand-in under stubs/).
+                        frm.btnAccept.PerformClick()
+                        sStatus = frm.StatusStrip1.Items("lblStatusLabel").Text
+                    End Sub)
                 Assert.True(oView.ShowView())
                 Assert.True(oDriver.Shown)
                 Assert.Equal(3, iRows)
+                Assert.Equal("3 Records found", sStatus)
             End Sub)
     End Sub
 End Class
