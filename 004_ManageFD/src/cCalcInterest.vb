@@ -359,6 +359,7 @@ Public Class cCalcInterest
                     ' lnTDSAmount is only assigned when tax is deducted, so it is zero otherwise.
                     Principal_Amount = Principal_Amount + lnInterestAmount - lnTDSAmount
                 End If
+                orow("NetInterestAmount") = moGlobalGen.CSng1(orow("GrossInterestAmount")) - moGlobalGen.CSng1(orow("TDSAmount"))
 
                 ' Result is growth of the balance over the original principal.
                 lnInterestAmount = Principal_Amount - mnPrincipalAmount

@@ -1220,18 +1220,18 @@ Public Class cDeposit
                     sSeclectFields = "*"
 
                 Case "M"
-                    sSeclectFields = " Format(SUM([MaturityAmount]),""#0.00"") As MaturityAmount, Format([DepositEndDate],""yyyy-mm"") AS DepositGroupedMonthly"
+                    sSeclectFields = " Format(SUM(vMaturity.[MaturityAmount]),""#0.00"") As MaturityAmount, Format([DepositEndDate],""yyyy-mm"") AS DepositGroupedMonthly"
                     sSeclectFields_Grouped = " GROUP BY Format([DepositEndDate],""yyyy-mm"")"
                 Case "Q"
-                    sSeclectFields = " Format(SUM([MaturityAmount]),""#0.00"") As MaturityAmount, Format([DepositEndDate],""yyyy-q"") AS DepositGroupedQuarterly"
+                    sSeclectFields = " Format(SUM(vMaturity.[MaturityAmount]),""#0.00"") As MaturityAmount, Format([DepositEndDate],""yyyy-q"") AS DepositGroupedQuarterly"
                     sSeclectFields_Grouped = " GROUP BY Format([DepositEndDate],""yyyy-q"")"
 
                 Case "A"
-                    sSeclectFields = " Format(SUM([MaturityAmount]),""#0.00"") As MaturityAmount, Format([DepositEndDate],""yyyy"") AS DepositGroupedYearly"
+                    sSeclectFields = " Format(SUM(vMaturity.[MaturityAmount]),""#0.00"") As MaturityAmount, Format([DepositEndDate],""yyyy"") AS DepositGroupedYearly"
                     sSeclectFields_Grouped = " GROUP BY Format([DepositEndDate],""yyyy"")"
 
                 Case "D"
-                    sSeclectFields = " Format(SUM([MaturityAmount]),""#0.00"") As MaturityAmount, Format([DepositEndDate],""yyyy-ddddd"") AS DepositGroupedDaily"
+                    sSeclectFields = " Format(SUM(vMaturity.[MaturityAmount]),""#0.00"") As MaturityAmount, Format([DepositEndDate],""yyyy-ddddd"") AS DepositGroupedDaily"
                     sSeclectFields_Grouped = " GROUP BY Format([DepositEndDate],""yyyy-ddddd"")"
 
             End Select
@@ -1856,6 +1856,7 @@ Public Class cDeposit
                 oDepositInterest_DataTable = ocDatabase.GetDataTableUsingDataReader(sLoadSQL, "DepositIntDataTable")
 
                 If mbDeleteInterestDetails = True Then
+                    oDepositInterest_DataTable.Columns("DepositId").DefaultValue = mlDepositId
                     For Each ocrow As Object In mtblInterestEntries.Rows
                         oDepositInterest_DataTable.ImportRow(ocrow)
                         orowTest = oDepositInterest_DataTable.Rows(oDepositInterest_DataTable.Rows.Count - 1)

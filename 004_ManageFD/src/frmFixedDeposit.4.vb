@@ -299,8 +299,9 @@ Partial Public Class frmFixedDeposit
             mlDepositId = oDeposit.DepositId
             LoadFDDAta(oDeposit)
 
-            ' Interest entries are listed only in edit, close and reopen modes.
-            If msFdFormMode = FDMode_UI.EditFD Or msFdFormMode = FDMode_UI.CloseFD Or msFdFormMode = FDMode_UI.ReopenFD Then
+            ' Interest entries are listed only in edit and close modes: reopen mode removes the page
+            ' that holds the grid.
+            If msFdFormMode = FDMode_UI.EditFD Or msFdFormMode = FDMode_UI.CloseFD Then
                 '*** Add Interest Entries To Grid
                 oDeposit.GroupInterestBy = "N"
 

@@ -193,6 +193,7 @@ Public Class frmPPFTran
             ocPPF.PPFId = mlPPFId
 
             ocPPF.DepositorId = cmbFirstHolder.SelectedValue
+            ocPPF.DepositorIdToGet = cmbFirstHolder.SelectedValue
             ocPPF.TranAmount = txtDepositAmount.Text
 
             If optDeposit.Checked = True Then

@@ -236,21 +236,21 @@ Public Module mGlobal
 #Region " Keys and lists "
 
     ''' <summary>
-    ''' Filters a key in a grid cell: function keys and Ctrl or Alt shortcuts are refused; moving
-    ''' keys pass; typed characters, Back and Delete pass and set bKeyPressed, since they change text.
+    ''' Filters a key in a grid cell: keys that move or edit pass, and Back and Delete set
+    ''' bKeyPressed, since they change text. Printable characters and other keys are refused here;
+    ''' each cell's KeyPress decides on the characters it takes.
     ''' </summary>
     Public Function IsKeyAllowed(ByVal e As KeyEventArgs, ByRef bKeyPressed As Boolean) As Boolean
         bKeyPressed = False
         Select Case e.KeyCode
+            Case Keys.Back, Keys.Delete
+                bKeyPressed = True
+                Return True
             Case Keys.Left, Keys.Right, Keys.Up, Keys.Down, Keys.Home, Keys.End, Keys.PageUp, Keys.PageDown, _
                  Keys.Tab, Keys.Enter, Keys.Escape, Keys.ShiftKey, Keys.ControlKey, Keys.Menu, Keys.CapsLock
                 Return True
-            Case Keys.F1 To Keys.F24, Keys.Insert
-                Return False
         End Select
-        If e.Control Or e.Alt Then Return False
-        bKeyPressed = True
-        Return True
+        Return False
     End Function
 
     ''' <summary>True when the key is a decimal point and sText has none yet.</summary>

@@ -6,7 +6,7 @@
 
 CREATE TABLE mst_bank (
     BankId LONG NOT NULL CONSTRAINT pk_mst_bank PRIMARY KEY,
-    BankName TEXT(120) NOT NULL
+    BankName TEXT(120)
 );
 
 CREATE TABLE mst_BankBranch (
@@ -14,17 +14,17 @@ CREATE TABLE mst_BankBranch (
     BranchName TEXT(120),
     BranchAddress TEXT(255),
     BranchPhoneNumber TEXT(50),
-    BranchEmail TEXT(100),
+    BranchEmail TEXT(120),
     AccountNo TEXT(50),
     BankId LONG NOT NULL
 );
 
 CREATE TABLE mst_Company (
     CompanyId LONG NOT NULL CONSTRAINT pk_mst_Company PRIMARY KEY,
-    CompanyName TEXT(120) NOT NULL,
+    CompanyName TEXT(120),
     CompanyAddress TEXT(255),
     CompanyPhone TEXT(50),
-    CompanyEmail TEXT(100),
+    CompanyEmail TEXT(120),
     CompanyPan TEXT(50),
     FinancialStartDate DATETIME,
     FinancialEndDate DATETIME
@@ -35,7 +35,7 @@ CREATE TABLE mst_companybranch (
     BranchName TEXT(120),
     BranchAddress TEXT(255),
     BranchPhoneNumber TEXT(50),
-    BranchEmail TEXT(100),
+    BranchEmail TEXT(120),
     CompanyId LONG NOT NULL
 );
 

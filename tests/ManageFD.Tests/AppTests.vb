@@ -17,6 +17,7 @@ Public Class AppTests
                 Dim oMain As frmMain = Global.ManageFD.My.MyProject.Forms.frmMain
                 oMain.Show()
                 Assert.StartsWith("Manage Fixed Deposit", oMain.Text)
+                Assert.DoesNotContain("+", oMain.Text)
                 Assert.True(oMain.RegisterToolStripMenuItem.Available)
                 Dim oFaults As New List(Of String)
                 Dim iItems As Integer = 0

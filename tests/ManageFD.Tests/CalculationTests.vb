@@ -40,11 +40,11 @@ Public Class CalculationTests
     <Fact>
     Public Sub KeyFilters()
         Dim bPressed As Boolean
-        Assert.True(IsKeyAllowed(New KeyEventArgs(Keys.A), bPressed))
-        Assert.True(bPressed)
+        Assert.False(IsKeyAllowed(New KeyEventArgs(Keys.A), bPressed))
+        Assert.False(bPressed)
         Assert.True(IsKeyAllowed(New KeyEventArgs(Keys.Left), bPressed))
         Assert.False(bPressed)
-        Assert.True(IsKeyAllowed(New KeyEventArgs(Keys.Back), bPressed))
+        Assert.True(IsKeyAllowed(New KeyEventArgs(Keys.Delete), bPressed))
         Assert.True(bPressed)
         Assert.False(IsKeyAllowed(New KeyEventArgs(Keys.V Or Keys.Control), bPressed))
         Assert.False(IsKeyAllowed(New KeyEventArgs(Keys.F5), bPressed))

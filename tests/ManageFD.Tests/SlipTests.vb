@@ -33,6 +33,17 @@ Public Class SlipTests
         Assert.Equal(New Date(2024, 11, 15), oRows(oRows.Count - 1)("InterestDate"))
     End Sub
 
+    <Fact>
+    Public Sub DepositInDaysGetsNetInterest()
+        Dim oDeposit As cDeposit = NewDeposit("C", 0)
+        oDeposit.DepositDays = 200
+        oDeposit.AutoCalcIntPayableDates = "A"
+        oDeposit.MakeInterestEntries()
+        Dim oRow As DataRow = oDeposit.InterestEntries_DataTable.Rows(0)
+        Assert.InRange(CDbl(oRow("GrossInterestAmount")), 600.0, 700.0)
+        Assert.Equal(CDbl(oRow("GrossInterestAmount")), CDbl(oRow("NetInterestAmount")), 2)
+    End Sub
+
     Private Shared Function FieldOf(ByVal oForm As Form, ByVal sName As String) As FieldInfo
         Return oForm.GetType().GetField(sName, BindingFlags.NonPublic Or BindingFlags.Instance)
     End Function
