@@ -46,6 +46,10 @@ Public Class ClsLangMaint
     Private madtDate() As Date = {Date.MinValue}
 
     Public mFillDataTable As DataTable
+    ' The new row that the grid started, until a value is put in it.
+    Private moUntouchedRow As DataRow
+    ' Mono's DataGridView starts and ends a new row unlike .NET's; only there the table helps it.
+    Private Shared ReadOnly mbMonoGrid As Boolean = Type.GetType("Mono.Runtime") IsNot Nothing
     Public mnVersionNo As Single = 1.0
     Public msDisplayString As String = ""
     Public msLangFileID As String = ""
@@ -278,6 +282,41 @@ Public Class ClsLangMaint
             .Add("Compare Message", GetType(String))
         End With
         mFillDataTable.Columns("Date").ReadOnly = True
+        AddHandler mFillDataTable.TableNewRow, AddressOf NewMessageRow
+        If mbMonoGrid Then
+            AddHandler mFillDataTable.ColumnChanged, AddressOf MessageTyped
+            AddHandler mFillDataTable.RowChanged, AddressOf MessageRowAdded
+        End If
+    End Sub
+
+    ''' <summary>A row that the grid adds for a new message takes the next Id and the time.</summary>
+    Private Sub NewMessageRow(ByVal sender As Object, ByVal e As DataTableNewRowEventArgs)
+        Dim oLastId As Object = mFillDataTable.Compute("MAX(Id)", "")
+        e.Row("Id") = If(IsDBNull(oLastId), 0, CInt(oLastId)) + 1
+        e.Row("Date") = DateTime.Now
+        moUntouchedRow = e.Row
+    End Sub
+
+    ''' <summary>
+    ''' Mono's grid cancels the pending edit of the row it leaves when it starts a new row, and so
+    ''' loses what was typed: a typed message goes into the table at once.
+    ''' </summary>
+    Private Sub MessageTyped(ByVal sender As Object, ByVal e As DataColumnChangeEventArgs)
+        If e.Row Is moUntouchedRow Then moUntouchedRow = Nothing
+        If e.Column.ColumnName <> "Message" Then Exit Sub
+        If e.Row.RowState = DataRowState.Detached Then
+            mFillDataTable.Rows.Add(e.Row)
+        Else
+            e.Row.EndEdit()
+        End If
+    End Sub
+
+    ''' <summary>Mono's grid may start a second new row and so commit the first one untouched: it is dropped.</summary>
+    Private Sub MessageRowAdded(ByVal sender As Object, ByVal e As DataRowChangeEventArgs)
+        If e.Action = DataRowAction.Add AndAlso e.Row Is moUntouchedRow Then
+            moUntouchedRow = Nothing
+            mFillDataTable.Rows.Remove(e.Row)
+        End If
     End Sub
 
 #End Region

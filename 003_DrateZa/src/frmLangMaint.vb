@@ -204,6 +204,8 @@ Public Class frmLangMaint
             If bNewFile Then
                 mbSaveFile = True
                 mobjLangMaint.CreateDataTable(sLangId)
+                ' A new file starts with its first message, ready to be typed in.
+                mobjLangMaint.mFillDataTable.Rows.Add(1, DateTime.Now)
             End If
 
 
@@ -800,6 +802,9 @@ Public Class frmLangMaint
             MenuStrip1.Font = ffsysFont
             grdLanguage.Font = ffsysFont
             lblVersion.Font = ffsysFont
+            ' Mono's grid keeps the cell font it was made with, and its menu strip keeps its size.
+            grdLanguage.DefaultCellStyle.Font = ffsysFont
+            MenuStrip1.Size = MenuStrip1.GetPreferredSize(Size.Empty)
 
             lblVersion.Width = grdLanguage.Width
             mbKeyPressed = False
@@ -834,6 +839,8 @@ Public Class frmLangMaint
                 MenuStrip1.Font = odlgFontDialog.Font
                 grdLanguage.Font = odlgFontDialog.Font
                 lblVersion.Font = odlgFontDialog.Font
+                grdLanguage.DefaultCellStyle.Font = odlgFontDialog.Font
+                MenuStrip1.Size = MenuStrip1.GetPreferredSize(Size.Empty)
                 ' The chosen font is stored and saved immediately, so the next Load applies it.
                 My.Settings.FontSetting = odlgFontDialog.Font
                 My.Settings.Save()
@@ -1050,7 +1057,7 @@ Public Class frmLangMaint
                             For j = 1 To CInt(objLangMaint.MessageCount - mobjLangMaint.MessageCount)
                                 Try
                                     drRow = mobjLangMaint.mFillDataTable.NewRow()
-                                    drRow("Id") = mobjLangMaint.MessageCount + j
+                                    drRow("Id") = mobjLangMaint.MessageCount + 1
                                     mobjLangMaint.mFillDataTable.Rows.Add(drRow)
                                     mobjLangMaint.AddLanguageId()
                                 Catch ex As Exception

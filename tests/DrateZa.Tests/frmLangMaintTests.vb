@@ -1,43 +1,161 @@
+Imports System.Drawing
 Imports System.IO
 Imports System.Reflection
 Imports DrateZa
 
 Public Class frmLangMaintTests
 
-    <Fact>
-    Public Sub EditorOpensFileAndSavesEditedMessage()
+    Private Const Flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
+
+    Private Shared Function NewFolder() As String
         Dim sPath As String = Path.Combine(Path.GetTempPath(), "drateza" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(sPath)
+        Return sPath
+    End Function
+
+    Private Shared Function NewFile(ByVal sPath As String, ByVal sLangId As String, ByVal iMessages As Integer) As ClsLangMaint
         Dim oLang As New ClsLangMaint
         oLang.ProgramID = "APP"
-        oLang.LanguageID = "ENG"
+        oLang.LanguageID = sLangId
         oLang.LanguageFilePath = sPath
-        oLang.AddLanguageId()
-        oLang.Message(1) = "First"
-        oLang.AddLanguageId()
-        oLang.Message(2) = "Second"
-        oLang.SaveLanguageFile()
+        For i As Integer = 1 To iMessages
+            oLang.AddLanguageId()
+            oLang.Message(i) = sLangId & " " & i
+        Next
+        Return oLang
+    End Function
+
+    Private Shared Function Reload(ByVal sPath As String, ByVal sProgramId As String, ByVal sLangId As String) As ClsLangMaint
+        Dim oRead As New ClsLangMaint
+        oRead.ProgramID = sProgramId
+        oRead.LanguageID = sLangId
+        oRead.LanguageFilePath = sPath
+        Assert.True(oRead.LoadLanguageFileNewFormat())
+        Return oRead
+    End Function
+
+    Private Shared Function FieldOf(Of T)(ByVal ofrm As frmLangMaint, ByVal sName As String) As T
+        Return CType(GetType(frmLangMaint).GetField(sName, Flags).GetValue(ofrm), T)
+    End Function
+
+    Private Shared Sub ReadFile(ByVal ofrm As frmLangMaint, ByVal sProgramId As String, ByVal sLangId As String, ByVal sPath As String, ByVal bNewFile As Boolean)
+        GetType(frmLangMaint).GetField("msFullPath", Flags).SetValue(ofrm, Path.Combine(sPath, sProgramId & sLangId & ".lang"))
+        GetType(frmLangMaint).GetMethod("ReadFile", Flags).Invoke(ofrm, New Object() {sProgramId, sLangId, sPath, bNewFile})
+    End Sub
+
+    ''' <summary>Answers every dialog that the form shows meanwhile with Yes, or with Open for a file dialog on sOpenFile.</summary>
+    Private Shared Function AnswerDialogs(ByVal ofrm As frmLangMaint, ByVal sOpenFile As String) As Timer
+        Dim oTimer As New Timer With {.Interval = 50}
+        AddHandler oTimer.Tick,
+            Sub()
+                For Each oDialog As Form In Application.OpenForms
+                    If oDialog IsNot ofrm AndAlso oDialog.Visible Then
+                        FieldOf(Of OpenFileDialog)(ofrm, "_OpenFileDialog1").FileName = sOpenFile
+                        oDialog.DialogResult = DialogResult.Yes
+                        Exit For
+                    End If
+                Next
+            End Sub
+        oTimer.Start()
+        Return oTimer
+    End Function
+
+    ''' <summary>Types sText into the message cell of row iRow, as the grid takes it from a user.</summary>
+    Private Shared Sub TypeMessage(ByVal grd As DataGridView, ByVal iRow As Integer, ByVal sText As String)
+        grd.CurrentCell = grd.Rows(iRow).Cells(2)
+        Application.DoEvents()
+        Assert.True(grd.IsCurrentCellInEditMode)
+        grd.EditingControl.Text = sText
+    End Sub
+
+    <Fact>
+    Public Sub EditorOpensFileAndSavesEditedMessage()
+        Dim sPath As String = NewFolder()
+        NewFile(sPath, "ENG", 2).SaveLanguageFile()
 
         Using ofrm As New frmLangMaint
             ofrm.Show()
-            Dim tForm As Type = GetType(frmLangMaint)
-            Dim flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
-            tForm.GetMethod("ReadFile", flags).Invoke(ofrm, New Object() {"APP", "ENG", sPath, False})
-            Dim grd As DataGridView = CType(tForm.GetField("_grdLanguage", flags).GetValue(ofrm), DataGridView)
+            ReadFile(ofrm, "APP", "ENG", sPath, False)
+            Dim grd As DataGridView = FieldOf(Of DataGridView)(ofrm, "_grdLanguage")
             Assert.Equal(2, CType(grd.DataSource, DataTable).Rows.Count)
-            Assert.Contains("APPENG.LANG Version: 1", CType(tForm.GetField("_lblVersion", flags).GetValue(ofrm), Label).Text)
+            Assert.Contains("APPENG.LANG Version: 1", FieldOf(Of Label)(ofrm, "_lblVersion").Text)
 
             CType(grd.DataSource, DataTable).Rows(1)("Message") = "Second, edited"
-            tForm.GetMethod("SaveLangFile", flags).Invoke(ofrm, Nothing)
+            GetType(frmLangMaint).GetMethod("SaveLangFile", Flags).Invoke(ofrm, Nothing)
             ofrm.Hide()
         End Using
 
-        Dim oRead As New ClsLangMaint
-        oRead.ProgramID = "APP"
-        oRead.LanguageID = "ENG"
-        oRead.LanguageFilePath = sPath
-        Assert.True(oRead.LoadLanguageFileNewFormat())
+        Dim oRead As ClsLangMaint = Reload(sPath, "APP", "ENG")
         Assert.Equal("Second, edited", oRead.GetLanguageString("2"))
-        Assert.Equal("First", oRead.GetLanguageString("1"))
+        Assert.Equal("ENG 1", oRead.GetLanguageString("1"))
+    End Sub
+
+    <Fact>
+    Public Sub NewFileIsFilledThroughTheGridAndSaved()
+        Dim sPath As String = NewFolder()
+        Using ofrm As New frmLangMaint
+            ofrm.Show()
+            Using oTimer As Timer = AnswerDialogs(ofrm, "")
+                ReadFile(ofrm, "NEW", "FRE", sPath, True)
+                Dim grd As DataGridView = FieldOf(Of DataGridView)(ofrm, "_grdLanguage")
+                TypeMessage(grd, 0, "Bonjour")
+                TypeMessage(grd, grd.Rows.Count - 1, "Au revoir")
+                grd.CurrentCell = grd.Rows(0).Cells(2)
+                FieldOf(Of ToolStripMenuItem)(ofrm, "_SaveToolStripMenuItem").PerformClick()
+            End Using
+            ofrm.Hide()
+        End Using
+
+        Dim oRead As ClsLangMaint = Reload(sPath, "NEW", "FRE")
+        Assert.Equal(2, oRead.MessageCount)
+        Assert.Equal("Bonjour", oRead.GetLanguageString("1"))
+        Assert.Equal("Au revoir", oRead.GetLanguageString("2"))
+    End Sub
+
+    <Fact>
+    Public Sub CompareWithALongerFileAddsOneRowAMessage()
+        Dim sPath As String = NewFolder()
+        NewFile(sPath, "ENG", 4).SaveLanguageFile()
+        NewFile(sPath, "FRE", 7).SaveLanguageFile()
+        Using ofrm As New frmLangMaint
+            ofrm.Show()
+            ReadFile(ofrm, "APP", "ENG", sPath, False)
+            Using oTimer As Timer = AnswerDialogs(ofrm, Path.Combine(sPath, "APPFRE.lang"))
+                FieldOf(Of ToolStripMenuItem)(ofrm, "_OpenCompareFileToolStripMenuItem").PerformClick()
+            End Using
+            Dim dt As DataTable = FieldOf(Of DataGridView)(ofrm, "_grdLanguage").DataSource
+            Assert.Equal({1, 2, 3, 4, 5, 6, 7}, dt.Rows.Cast(Of DataRow)().Select(Function(r) CInt(r("Id"))))
+            Assert.Equal("FRE 7", dt.Rows(6)("Compare Message"))
+            dt.Rows(5)("Message") = "ENG 6"
+            GetType(frmLangMaint).GetMethod("SaveLangFile", Flags).Invoke(ofrm, Nothing)
+            ofrm.Hide()
+        End Using
+
+        Dim oRead As ClsLangMaint = Reload(sPath, "APP", "ENG")
+        Assert.Equal(7, oRead.MessageCount)
+        Assert.Equal("ENG 4", oRead.GetLanguageString("4"))
+        Assert.Equal("ENG 6", oRead.GetLanguageString("6"))
+        Assert.Equal("", oRead.GetLanguageString("7"))
+    End Sub
+
+    <Fact>
+    Public Sub LargerFontShowsInTheGridAndKeepsEveryMenu()
+        Dim oSettings As Object = GetType(frmLangMaint).Assembly.GetType("DrateZa.My.MySettings").GetProperty("Default").GetValue(Nothing)
+        Dim oOldFont As Font = oSettings.FontSetting
+        oSettings.FontSetting = New Font("Microsoft Sans Serif", 11, FontStyle.Bold)
+        Try
+            Using ofrm As New frmLangMaint
+                ofrm.Show()
+                Dim oMenu As MenuStrip = FieldOf(Of MenuStrip)(ofrm, "_MenuStrip1")
+                For Each oItem As ToolStripItem In oMenu.Items
+                    Assert.Equal(ToolStripItemPlacement.Main, oItem.Placement)
+                    Assert.True(oItem.Bounds.Right <= oMenu.Width, oItem.Text & " is cut off")
+                Next
+                Assert.Equal(11.0F, FieldOf(Of DataGridView)(ofrm, "_grdLanguage").DefaultCellStyle.Font.Size)
+                ofrm.Hide()
+            End Using
+        Finally
+            oSettings.FontSetting = oOldFont
+        End Try
     End Sub
 End Class
