@@ -465,9 +465,10 @@ Public Class cExcelClass
         Dim iNewImgIndex As Integer
         Dim iPixelPerInch As Integer
         iPixelPerInch = GetDefaultPixelPerInch()
-        ' Shapes is 1-based, so Count indexes the most recently added shape. The picture must
-        ' already be on the sheet before this call, and with no shapes at all Item(0) fails; there
-        ' is no Try here, so that error reaches the caller.
+        ' The logo is inserted from sLogoFilePath (not linked, saved with the workbook: msoFalse,
+        ' msoTrue). Shapes is 1-based, so Count then indexes it. There is no Try here, so a missing
+        ' file reaches the caller.
+        moWorkSheet.Shapes.AddPicture(sLogoFilePath, 0, -1, 0, 0, nLogoWidth * 72, nLogoHeight * 72)
         iNewImgIndex = moWorkSheet.Shapes.Count
         ' Rows the logo covers: height in inches times points per inch, divided by 12.5. For
         ' example, a 1-inch logo gives 72 / 12.5 = 5.76, which CInt rounds to 6.
@@ -609,15 +610,17 @@ Public Class cExcelClass
                         iCurrentTableRowIndex = iCurrentTableRowIndex + 1
                     Next
 
-                    If oDataTable.Columns.Count >= iAlphabetCnt Then
-                        sCalcString = sAlphabets.Substring((oDataTable.Columns.Count \ iAlphabetCnt) - 1, 1)
+                    ' The end column counts from the start column: iColIndex is the 0-based
+                    ' index of the spare column after the data.
+                    iColIndex = iStartColIndex + oDataTable.Columns.Count - 1
+                    If iColIndex >= iAlphabetCnt Then
+                        sCalcString = sAlphabets.Substring((iColIndex \ iAlphabetCnt) - 1, 1)
                     End If
 
-                    sCalcString = sCalcString & sAlphabets.Substring(oDataTable.Columns.Count Mod iAlphabetCnt, 1)
-                    ' The range matches arrData in size when the start column is 1 and there are
-                    ' fewer than 26 columns. For example, start row 2 with 3 rows and 4 columns
-                    ' gives "A2:E5", which is 4 rows by 5 columns, the spare row and column
-                    ' included.
+                    sCalcString = sCalcString & sAlphabets.Substring(iColIndex Mod iAlphabetCnt, 1)
+                    ' The range matches arrData in size, the spare row and column included. For
+                    ' example, start row 2 and start column 3 with 3 rows and 4 columns gives
+                    ' "C2:G5", which is 4 rows by 5 columns.
                     sIndex = String.Format(Chr(64 + iStartColIndex) & iStartRowIndex & ":{0}{1}", sCalcString, (oDataTable.Rows.Count + iStartRowIndex))
 
                     If bApplyDataType Then

@@ -297,8 +297,8 @@ Public Class cWordPrintNet
 			mnLeftMargin = Value
 		End Set
 	End Property
-	Public WriteOnly Property DefaultSeparator() As Single
-		Set(ByVal Value As Single)
+	Public WriteOnly Property DefaultSeparator() As String
+		Set(ByVal Value As String)
 			msDefaultSeparator = CStr(Value)
 		End Set
 	End Property

@@ -461,7 +461,8 @@ Public Class frmLookup
             miSelect = moDataTable.Columns.Count - 1
             With grdLookup
                 If .DataSource IsNot Nothing Then
-                    .ColumnHeadersHeight = 5
+                    ' Under AutoSize .NET ignores this height; Mono would apply it and hide the headers.
+                    If .ColumnHeadersHeightSizeMode <> DataGridViewColumnHeadersHeightSizeMode.AutoSize Then .ColumnHeadersHeight = 5
 
                     .Columns(miSelect).DisplayIndex = 0
                     For miCount = 0 To grdLookup.Columns.Count - 2
@@ -1402,7 +1403,8 @@ Public Class frmLookup
 
             With grdLookup
                 If .DataSource IsNot Nothing Then
-                    .ColumnHeadersHeight = 5
+                    ' Under AutoSize .NET ignores this height; Mono would apply it and hide the headers.
+                    If .ColumnHeadersHeightSizeMode <> DataGridViewColumnHeadersHeightSizeMode.AutoSize Then .ColumnHeadersHeight = 5
                     .ColumnHeadersVisible = True
                     If mbShowSelection = True Then
 
@@ -1417,6 +1419,8 @@ Public Class frmLookup
                         ' pass. The header text set below uses the same names, and the search and
                         ' the Excel sort rely on that.
                         moDataTable.Columns(miCount).ColumnName = muaColumnsInfo(miCount).sColumnName
+                        ' Mono's grid keeps the old column name after the rename.
+                        .Columns(miCount).Name = muaColumnsInfo(miCount).sColumnName
                     Next
                     For miCount = 0 To msHiddenColumnName.Length - 2
 

@@ -814,9 +814,17 @@ Namespace Microsoft.Office.Interop.Excel
         Public Property RightFooter() As String = ""
     End Class
 
-    ''' <summary>The pictures on a sheet; nothing in the stand-in adds one.</summary>
+    ''' <summary>The pictures on a sheet.</summary>
     Public Class Shapes
         Private ReadOnly moList As New List(Of Shape)
+        ''' <summary>Puts the picture of an existing file on the sheet; LinkToFile and SaveWithDocument are kept as given.</summary>
+        Public Function AddPicture(ByVal Filename As String, ByVal LinkToFile As Integer, ByVal SaveWithDocument As Integer, _
+                                   ByVal Left As Single, ByVal Top As Single, ByVal Width As Single, ByVal Height As Single) As Shape
+            If Not File.Exists(Filename) Then Throw New FileNotFoundException("The picture file can't be found.", Filename)
+            Dim oShape As New Shape With {.FileName = Filename, .Left = Left, .Top = Top, .Width = Width, .Height = Height}
+            moList.Add(oShape)
+            Return oShape
+        End Function
         Public ReadOnly Property Count() As Integer
             Get
                 Return moList.Count
@@ -828,6 +836,8 @@ Namespace Microsoft.Office.Interop.Excel
     End Class
 
     Public Class Shape
+        ''' <summary>The picture's file (the stand-in's own, so a test can read it).</summary>
+        Public Property FileName() As String
         Public Property Height() As Single
         Public Property Width() As Single
         Public Property Top() As Single

@@ -65,6 +65,52 @@ Public Class ExcelHostTests
     End Sub
 
     <Fact>
+    Public Sub TableFromALaterStartColumnKeepsEveryColumn()
+        UiThread.Run(
+            Sub()
+                Dim ds As New DataSet
+                Dim dt As DataTable = NewTable("Deposits", "Alpha", "Beta")
+                dt.Columns.Add("Amount", GetType(Integer))
+                dt.Rows(0)("Amount") = 1000
+                dt.Rows(1)("Amount") = 2000
+                ds.Tables.Add(dt)
+                Dim oExcel As New cExcelClass
+                Assert.True(oExcel.SendDataToExcel(ds, 2, 3), oExcel.ErrorMessage)
+                Dim oSheet As Microsoft.Office.Interop.Excel.Worksheet = oExcel.ExcelWorksheet
+                Assert.Equal("1", oSheet.Cells(2, 3).Value)
+                Assert.Equal("Beta", oSheet.Cells(3, 4).Value)
+                Assert.Equal("2000", oSheet.Cells(3, 5).Value)
+                oExcel.EndExcel()
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub LogoIsInsertedSizedAndPlaced()
+        UiThread.Run(
+            Sub()
+                Dim sLogo As String = Path.Combine(Path.GetTempPath(), "logo" & Guid.NewGuid().ToString("N") & ".png")
+                Using oBitmap As New Bitmap(20, 10)
+                    oBitmap.Save(sLogo)
+                End Using
+                Dim oExcel As New cExcelClass
+                Assert.True(oExcel.InitExcel())
+                Dim iRow As Integer = 1
+                oExcel.DisplayLogo(1, 2, sLogo, 2, iRow, 4)
+                Dim oShapes As Microsoft.Office.Interop.Excel.Shapes = oExcel.ExcelWorksheet.Shapes
+                Assert.Equal(1, oShapes.Count)
+                Dim oLogo As Microsoft.Office.Interop.Excel.Shape = oShapes.Item(1)
+                Assert.Equal(sLogo, oLogo.FileName)
+                Assert.Equal(72.0F, oLogo.Height)
+                Assert.Equal(144.0F, oLogo.Width)
+                Assert.Equal(0.0F, oLogo.Top)
+                ' Right alignment: the right edge of the four merged columns.
+                Assert.Equal(CSng(oExcel.ExcelWorksheet.Range("A1:D1").Width - 144), oLogo.Left)
+                Assert.Equal(8, iRow)
+                oExcel.EndExcel()
+            End Sub)
+    End Sub
+
+    <Fact>
     Public Sub RangesArraysAndPageSetup()
         UiThread.Run(
             Sub()

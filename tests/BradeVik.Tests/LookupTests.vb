@@ -22,9 +22,11 @@ Public Class LookupTests
                 Dim sFormCaption As String = ""
                 Dim bHidden As Boolean
                 Dim iFoundRow As Integer = -1
+                Dim iHeaderHeight As Integer
                 Dim oDriver As New FormDriver(Of frmLookup)(
                     Sub(frm)
                         sFormCaption = frm.Text
+                        iHeaderHeight = frm.grdLookup.ColumnHeadersHeight
                         bHidden = Not frm.grdLookup.Columns("Secret").Visible
                         frm.txtSearch.Text = "3"
                         iFoundRow = frm.grdLookup.CurrentCell.RowIndex
@@ -38,12 +40,45 @@ Public Class LookupTests
                 Assert.True(oDriver.Shown, "shown")
                 Assert.Contains("Items", sFormCaption)
                 Assert.True(bHidden, "hidden")
+                Assert.True(iHeaderHeight >= 15, "header height " & iHeaderHeight)
                 Assert.Equal(2, iFoundRow)
                 Dim dtSelected As DataTable = oLookup.SelectedDataSet.Tables(0)
                 Assert.Equal(2, dtSelected.Rows.Count)
                 Assert.Equal("Alpha", dtSelected.Rows(0)("Name"))
                 Assert.Equal("Gamma", dtSelected.Rows(1)("Name"))
                 Assert.False(dtSelected.Columns.Contains("Select"))
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ViewSearchesByTheColumnNamesItWasGiven()
+        UiThread.Run(
+            Sub()
+                Dim ds As New DataSet
+                Dim dt As DataTable = ds.Tables.Add("Banks")
+                dt.Columns.Add("BankName", GetType(String))
+                dt.Columns.Add("City", GetType(String))
+                dt.Rows.Add("SBI", "Mumbai")
+                dt.Rows.Add("HDFC", "Pune")
+                dt.Rows.Add("ICICI", "Delhi")
+                Dim oView As New cView With {.Caption = "Banks", .Dataset = ds}
+                oView.GridColumnName(0) = "Bank"
+                oView.GridColumnName(1) = "Town"
+                Dim iHeaderHeight As Integer
+                Dim iFoundRow As Integer = -1
+                Dim oDriver As New FormDriver(Of frmLookup)(
+                    Sub(frm)
+                        iHeaderHeight = frm.grdLookup.ColumnHeadersHeight
+                        ' As a click on the Town column does: the search then looks in it.
+                        GetType(frmLookup).GetMethod("grdLookup_CellClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm, New Object() {frm.grdLookup, New DataGridViewCellEventArgs(1, 0)})
+                        frm.txtSearch.Text = "Pune"
+                        iFoundRow = frm.grdLookup.CurrentCell.RowIndex
+                        Assert.Equal("Town", frm.grdLookup.CurrentCell.OwningColumn.Name)
+                    End Sub)
+                Assert.True(oView.ShowView())
+                Assert.True(oDriver.Shown)
+                Assert.True(iHeaderHeight >= 15, "header height " & iHeaderHeight)
+                Assert.Equal(1, iFoundRow)
             End Sub)
     End Sub
 

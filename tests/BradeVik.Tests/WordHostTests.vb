@@ -16,12 +16,13 @@ Public Class WordHostTests
                 Assert.NotNull(oWord.WrdDoc)
                 oWord.OutTextToWord("Deposit report", cWordPrintNet.ReportDataType.Header, False)
                 oWord.OutTextToWord("Body text", cWordPrintNet.ReportDataType.Detail, False)
+                oWord.DefaultSeparator = "|"
                 oWord.StartTable()
                 oWord.AddColumn()
                 oWord.AddColumn()
                 Dim aoData(1, 1) As Object
                 aoData(0, 0) = "Bank" : aoData(0, 1) = "Amount"
-                aoData(1, 0) = "SBI" : aoData(1, 1) = "1000"
+                aoData(1, 0) = "SBI; Main" : aoData(1, 1) = "1000"
                 oWord.SendDataToTable(aoData, cWordPrintNet.ReportDataType.Detail, True)
                 oWord.InsertLine()
                 oWord.InsertAFile(sInsert)
@@ -33,7 +34,7 @@ Public Class WordHostTests
                 Assert.Contains("Deposit report", sText)
                 Assert.Contains("Body text", sText)
                 Assert.Contains("Bank" & vbTab & "Amount", sText)
-                Assert.Contains("SBI" & vbTab & "1000", sText)
+                Assert.Contains("SBI; Main" & vbTab & "1000", sText)
                 Assert.Contains("Inserted line", sText)
                 Assert.Contains("Page {PAGE}", sText)
                 Assert.True(sText.IndexOf("Deposit report") < sText.IndexOf("Body text"))
