@@ -817,7 +817,7 @@ Namespace Microsoft.Office.Interop.Excel
     ''' <summary>The pictures on a sheet.</summary>
     Public Class Shapes
         Private ReadOnly moList As New List(Of Shape)
-        ''' <summary>Puts the picture of an existing file on the sheet; LinkToFile and SaveWithDocument are kept as given.</summary>
+        ''' <summary>Puts the picture of an existing file on the sheet; LinkToFile and SaveWithDocument are not used.</summary>
         Public Function AddPicture(ByVal Filename As String, ByVal LinkToFile As Integer, ByVal SaveWithDocument As Integer, _
                                    ByVal Left As Single, ByVal Top As Single, ByVal Width As Single, ByVal Height As Single) As Shape
             If Not File.Exists(Filename) Then Throw New FileNotFoundException("The picture file can't be found.", Filename)
