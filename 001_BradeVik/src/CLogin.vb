@@ -444,6 +444,8 @@ Public Class cLogin
             moException.ShowMessage = True
             moException.HandleException(ex)
         Finally
+            If frmLoginObj IsNot Nothing Then frmLoginObj.Dispose()
+            If imgObj IsNot Nothing Then imgObj.Dispose()
             frmLoginObj = Nothing
             ShowLogin = bRetVal
         End Try
@@ -774,13 +776,15 @@ Public Class cLogin
     Public Function SavaUser() As Boolean
         Dim bRetVal As Boolean, bDBOpen As Boolean
         Dim sSqlQuery As String
+        Dim sEncryptedPassword As String
         Try
-            EncryptPassword(msPassword)
+            sEncryptedPassword = msPassword
+            EncryptPassword(sEncryptedPassword)
             bRetVal = False
             bDBOpen = False
             'Form the query
             If msUserId <> "" Then
-                sSqlQuery = "INSERT INTO [Users] VALUES('" & Replace(msUserId, "'", "''") & "','" & msPassword & "','" & Replace(msUserPermissions, "'", "''") & "')"
+                sSqlQuery = "INSERT INTO [Users] VALUES('" & Replace(msUserId, "'", "''") & "','" & sEncryptedPassword & "','" & Replace(msUserPermissions, "'", "''") & "')"
                 'Get the connection.
                 If SetConnection() Then
                     bDBOpen = True
@@ -1025,6 +1029,7 @@ Public Class cLogin
         Dim bRetVal As Boolean
         Dim iCount As Integer
         Dim sqlString As String
+        Dim bDBOpen As Boolean
         Try
             msErrorMsg = ""
             bRetVal = False
@@ -1033,8 +1038,10 @@ Public Class cLogin
                         moGlobalGen.QuotedString(msUserId, False)
             'Open the connection
             If moDatabase.OpenConnection() Then
+                bDBOpen = True
                 iCount = CInt(moDatabase.ExecuteQuery(mCommonGlobals.CommandType.ExecuteScalar, sqlString))
                 moDatabase.CloseConnection()
+                bDBOpen = False
             End If
             If iCount > 0 Then
                 bRetVal = True
@@ -1042,6 +1049,10 @@ Public Class cLogin
                 msErrorMsg = Space(5) & "Invalid User Name."
             End If
         Catch ex As Exception
+            If bDBOpen Then
+                moDatabase.CloseConnection()
+                bDBOpen = False
+            End If
             bRetVal = False
             moException.HandleException(ex)
         Finally
