@@ -47,10 +47,11 @@ Public Class cException
             ' line break, then the stack trace. InStr returns 19 for Boom, so Substring(24) starts
             ' just after the line break.
             iPosition = InStr(ex.ToString, ex.Message)
+            Dim iStart As Integer = Math.Min(iPosition + Len(ex.Message) + 1, Len(ex.ToString))
             If mbWebApplication Then
-                WriteLog(ex.ToString.Substring(iPosition + Len(ex.Message) + 1), "", "")
+                WriteLog(ex.ToString.Substring(iStart), "", "")
             Else
-                My.Application.Log.WriteException(ex, TraceEventType.Error, ex.ToString.Substring(iPosition + Len(ex.Message) + 1))
+                My.Application.Log.WriteException(ex, TraceEventType.Error, ex.ToString.Substring(iStart))
             End If
 
         End If

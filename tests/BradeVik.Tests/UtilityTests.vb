@@ -14,6 +14,8 @@ Public Class UtilityTests
                 Catch ex As Exception
                     oException.HandleException(ex)
                 End Try
+                ' One that was never thrown has no stack trace after its message.
+                oException.HandleException(New InvalidOperationException("Never thrown"))
                 Dim sLog As String = File.ReadAllText(Path.Combine(sFolder, "BrabetiaLog.Log"))
                 Assert.Contains(">> ", sLog)
                 Assert.Contains("UtilityTests", sLog)
