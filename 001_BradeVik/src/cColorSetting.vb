@@ -449,6 +449,7 @@ Public Class cColorSetting
             oFrm.ShowDialog()
 
             'destroy form object
+            oFrm.Dispose()
             oFrm = Nothing
 
         Catch ex As Exception
