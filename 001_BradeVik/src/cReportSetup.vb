@@ -213,6 +213,7 @@ Public Class cReportSetup
             With ofrmMail
                 .ShowInTaskbar = False
                 .ShowDialog()
+                .Dispose()
             End With
             ofrmMail = Nothing
         Catch ex As Exception
@@ -250,7 +251,6 @@ Public Class cReportSetup
         Dim sFontName As String
         Dim sFontStyleValue As String
         Dim sConfigPath As String
-        Dim sFileExport As String
         Dim sValue As String
         Dim koConfig As KeyValueConfigurationCollection
         Try
@@ -262,16 +262,8 @@ Public Class cReportSetup
                 koConfig = moConfig.AppSettings.Settings
                 sConfigPath = moConfig.FilePath
                 If File.Exists(sConfigPath) = True Then
-                    'check that file is not readonly.
-                    If (File.GetAttributes(sConfigPath) And FileAttributes.ReadOnly) Then
-                        sFileExport = "Cannot save settings to : " & sConfigPath & " file.Please check file attributes."
-                        ' The message box uses Caption as its title, so Caption should be set
-                        ' before settings are loaded or saved.
-                        MsgBox(sFileExport, MsgBoxStyle.OkOnly, msCaption)
-                        bReturn = False
-                    Else
-                        bReturn = True
-                    End If
+                    ' Reading needs no write access, so a read-only file is still loaded.
+                    bReturn = True
                 Else
                     bReturn = False
                 End If
@@ -421,7 +413,7 @@ Public Class cReportSetup
             End Select
         End If
         'Set the font
-        moFont = New Font(sFontName, CInt(iFontSize), moFontStyle, GraphicsUnit.Point, 0)
+        moFont = New Font(sFontName, iFontSize, moFontStyle, GraphicsUnit.Point, 0)
     End Sub
     ''' <summary>
     ''' Each key is written and saved on its own, so an exception partway through leaves the earlier
@@ -442,90 +434,89 @@ Public Class cReportSetup
             End If
 
             'save HeaderInfo
-            If (WriteSettingToConfig(msKeyHeaderInfo, msHeaderInfo) = True) Then
+            If (WriteSettingToConfig(msKeyHeaderInfo, msHeaderInfo) = True) AndAlso bReturn Then
                 bReturn = True
             Else
                 bReturn = False
             End If
 
             'save CustomerLogo FilePath
-            If (WriteSettingToConfig(msKeyCustLogoFilePath, msCustomerLogoFilePath) = True) Then
+            If (WriteSettingToConfig(msKeyCustLogoFilePath, msCustomerLogoFilePath) = True) AndAlso bReturn Then
                 bReturn = True
             Else
                 bReturn = False
             End If
 
             'save CustomerLogo Alignment 
-            If (WriteSettingToConfig(msKeyCustLogoAlignment, CStr(moCustomerLogoAlignment)) = True) Then
+            If (WriteSettingToConfig(msKeyCustLogoAlignment, CStr(moCustomerLogoAlignment)) = True) AndAlso bReturn Then
                 bReturn = True
             Else
                 bReturn = False
             End If
 
             'save HeaderFont Name
-            If (WriteSettingToConfig(msKeyHeaderFontName, moHeaderFont.Name) = True) Then
+            If (WriteSettingToConfig(msKeyHeaderFontName, moHeaderFont.Name) = True) AndAlso bReturn Then
                 bReturn = True
             Else
                 bReturn = False
             End If
             'save HeaderFont  Size
-            If (WriteSettingToConfig(msKeyHeaderFontSize, CStr(moHeaderFont.Size)) = True) Then
+            If (WriteSettingToConfig(msKeyHeaderFontSize, CStr(moHeaderFont.Size)) = True) AndAlso bReturn Then
                 bReturn = True
             Else
                 bReturn = False
             End If
             'save HeaderFont Style
-            If (WriteSettingToConfig(msKeyHeaderFontStyle, CStr(moHeaderFont.Style)) = True) Then
+            If (WriteSettingToConfig(msKeyHeaderFontStyle, CStr(moHeaderFont.Style)) = True) AndAlso bReturn Then
                 bReturn = True
             Else
                 bReturn = False
             End If
             'save HeaderFont Color
-            If (WriteSettingToConfig(msKeyHeaderFontColor, CStr(moHeaderFontColor.ToArgb)) = True) Then
+            If (WriteSettingToConfig(msKeyHeaderFontColor, CStr(moHeaderFontColor.ToArgb)) = True) AndAlso bReturn Then
                 bReturn = True
             Else
                 bReturn = False
             End If
             'save DetailFont Name
-            If (WriteSettingToConfig(msKeyDetailFontName, moDetailFont.Name) = True) Then
+            If (WriteSettingToConfig(msKeyDetailFontName, moDetailFont.Name) = True) AndAlso bReturn Then
                 bReturn = True
             Else
                 bReturn = False
             End If
             'save DetailFont Size
-            If (WriteSettingToConfig(msKeyDetailFontSize, CStr(moDetailFont.Size)) = True) Then
+            If (WriteSettingToConfig(msKeyDetailFontSize, CStr(moDetailFont.Size)) = True) AndAlso bReturn Then
                 bReturn = True
             Else
                 bReturn = False
             End If
             'save DetailFont Style
-            If (WriteSettingToConfig(msKeyDetailFontStyle, CStr(moDetailFont.Style)) = True) Then
+            If (WriteSettingToConfig(msKeyDetailFontStyle, CStr(moDetailFont.Style)) = True) AndAlso bReturn Then
                 bReturn = True
             Else
                 bReturn = False
             End If
             'save DetailFont Color
-            If (WriteSettingToConfig(msKeyDetailFontColor, CStr(moDetailFontColor.ToArgb)) = True) Then
+            If (WriteSettingToConfig(msKeyDetailFontColor, CStr(moDetailFontColor.ToArgb)) = True) AndAlso bReturn Then
                 bReturn = True
             Else
                 bReturn = False
             End If
             'save Display Page No
-            If (WriteSettingToConfig(msKeyDisplayPageNo, CStr(mbDisplayPageNo)) = True) Then
+            If (WriteSettingToConfig(msKeyDisplayPageNo, CStr(mbDisplayPageNo)) = True) AndAlso bReturn Then
                 bReturn = True
             Else
                 bReturn = False
             End If
-            bReturn = True
             'save Display Date
-            If (WriteSettingToConfig(msKeyDisplayDate, CStr(mbDisplayDate)) = True) Then
+            If (WriteSettingToConfig(msKeyDisplayDate, CStr(mbDisplayDate)) = True) AndAlso bReturn Then
                 bReturn = True
             Else
                 bReturn = False
             End If
-            bReturn = True
             moConfig = Nothing
         Catch ex As Exception
+            bReturn = False
             ' Callers read this text through ErrorMsg. The log hint is added only when the shared
             ' handler writes to a log.
             msErrorMsg = "Error occured in saving report setup."
