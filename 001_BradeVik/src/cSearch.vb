@@ -106,7 +106,7 @@ Public Class cSearch
             Next
 
             'If column type is found match then expression to search is prepared then find if any record exists in datatable
-            If msFilterExpression IsNot Nothing Then
+            If msFilterExpression <> "" Then
                 moDataRowFound = moDataTable.Select(msFilterExpression)
                 'if record is found then select the first row in the grid that matches the searched row
                 If moDataRowFound.Length <> 0 Then
@@ -173,7 +173,7 @@ Public Class cSearch
                     Case "String"
                         ' Substring match with single quotes doubled, so it's becomes [Col] Like
                         ' '%it''s%'.
-                        msFilterExpression = "[" & msSourceSortedColumn & "] Like '%" & sSearchString.Replace("'", "''") & "%'"
+                        msFilterExpression = "[" & msSourceSortedColumn & "] Like '%" & EscapeLikeValue(sSearchString).Replace("'", "''") & "%'"
                     Case "DateTime"
                         If IsDate(sSearchString) Then
                             msFilterExpression = "[" & msSourceSortedColumn & "] = #" & sSearchString & "#"
@@ -187,6 +187,22 @@ Public Class cSearch
     End Sub
 
     ''' <summary>
+    ''' Wraps the Like wildcard and bracket characters in brackets so they match literally.
+    ''' </summary>
+    Private Function EscapeLikeValue(ByVal sValue As String) As String
+        Dim oBuilder As New System.Text.StringBuilder
+        For Each cSearchChar As Char In sValue
+            Select Case cSearchChar
+                Case "["c, "]"c, "*"c, "%"c
+                    oBuilder.Append("[").Append(cSearchChar).Append("]")
+                Case Else
+                    oBuilder.Append(cSearchChar)
+            End Select
+        Next
+        Return oBuilder.ToString()
+    End Function
+
+    ''' <summary>
     ''' Selects the next matching grid row after the one GetFirstRow or the previous call selected.
     ''' </summary>
     Public Sub GetNextRow()
@@ -198,7 +214,7 @@ Public Class cSearch
 
         Try
             mbFound = False
-            If miGridLastRowIndex <> 0 And miGridLastRowIndex <> 1 Then
+            If miGridLastRowIndex <> 0 Then
                 moSourceGrid.Rows(miGridLastRowIndex - 1).Selected = False
             Else
                 moSourceGrid.Rows(miGridLastRowIndex).Selected = False

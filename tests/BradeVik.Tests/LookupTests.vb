@@ -83,6 +83,32 @@ Public Class LookupTests
     End Sub
 
     <Fact>
+    Public Sub ViewSearchTakesTextAsTyped()
+        UiThread.Run(
+            Sub()
+                Dim ds As New DataSet
+                Dim dt As DataTable = ds.Tables.Add("Banks")
+                dt.Columns.Add("BankName", GetType(String))
+                dt.Rows.Add("SBI")
+                dt.Rows.Add("SBI [Main]")
+                dt.Rows.Add("ICICI")
+                Dim oView As New cView With {.Caption = "Banks", .Dataset = ds}
+                Dim iBracketRow, iSelectedOnBlank As Integer
+                Dim oDriver As New FormDriver(Of frmLookup)(
+                    Sub(frm)
+                        frm.txtSearch.Text = "["
+                        iBracketRow = frm.grdLookup.CurrentCell.RowIndex
+                        frm.txtSearch.Text = ""
+                        iSelectedOnBlank = frm.grdLookup.SelectedRows.Count
+                    End Sub)
+                Assert.True(oView.ShowView())
+                Assert.True(oDriver.Shown)
+                Assert.Equal(1, iBracketRow)
+                Assert.Equal(0, iSelectedOnBlank)
+            End Sub)
+    End Sub
+
+    <Fact>
     Public Sub LookupWithoutCaptionIsRefused()
         UiThread.Run(
             Sub()
