@@ -66,6 +66,9 @@ Public Class cView
             ShowView = False
             moException.HandleException(ex)
         Finally
+            If oView Is Nothing = False Then
+                oView.Dispose()
+            End If
             oView = Nothing
         End Try
     End Function
