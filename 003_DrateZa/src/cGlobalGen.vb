@@ -3,6 +3,8 @@ Option Explicit On
 Imports System.Windows.Forms
 Imports System.Drawing
 Imports System.Data
+Imports System.Reflection
+Imports System.Collections.Generic
 Public Class cGlobalGen
 
     Dim moException As New cException
@@ -27,20 +29,34 @@ Public Class cGlobalGen
     Public Sub ClearCaptionsAndTooltips(ByRef currform As Form)
         'Clear all text: form title and controls
         Dim ctl As Control
-        Dim t As New System.Windows.Forms.ToolTip
+        Dim t As System.Windows.Forms.ToolTip
         Try
             'Title
             currform.Text = ""
+            Dim tips As List(Of ToolTip) = FormToolTips(currform)
 
             'Controls
             For Each ctl In currform.Controls
                 ctl.Text = ""
-                t.SetToolTip(ctl, "")
+                For Each t In tips
+                    t.SetToolTip(ctl, "")
+                Next t
             Next ctl
         Catch ex As System.Exception
             moException.HandleException(ex)
         End Try
     End Sub
+    Private Function FormToolTips(ByVal currform As Form) As List(Of ToolTip)
+        'Tooltip components declared as fields of the form
+        Dim tips As New List(Of ToolTip)
+        For Each fi As FieldInfo In currform.GetType().GetFields(BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic)
+            If GetType(ToolTip).IsAssignableFrom(fi.FieldType) Then
+                Dim tip As ToolTip = TryCast(fi.GetValue(currform), ToolTip)
+                If tip IsNot Nothing AndAlso Not tips.Contains(tip) Then tips.Add(tip)
+            End If
+        Next
+        Return tips
+    End Function
     ''' <summary>
     ''' Recurses into any control that has children, so nested containers are restyled too.
     ''' </summary>
