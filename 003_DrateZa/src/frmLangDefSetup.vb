@@ -245,9 +245,7 @@ Public Class frmLangDefSetup
                     cmdDelete.Enabled = False
                 Else
                     ' The blank entry cannot be deleted either.
-                    If cboLanguage.Text <> "" Then
-                        cmdDelete.Enabled = True
-                    End If
+                    cmdDelete.Enabled = (cboLanguage.Text <> "")
                 End If
                 If cboLanguage.Text = "" Then
                     Me.txtLangName.Enabled = False
