@@ -48,10 +48,10 @@ Public Class TestInt
 
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
         Dim rFormat As Integer
-        ' An item must be chosen first, since with no selection SelectedItem is Nothing and
-        ' ToString throws. Each Case string must match the text added in TestInt_Load exactly,
+        ' With no selection SelectedItem is Nothing, which converts to an empty string and
+        ' leaves rFormat at 0. Each Case string must match the text added in TestInt_Load exactly,
         ' including the lowercase "paise", or rFormat stays 0.
-        Select Case cmbFormat.SelectedItem.ToString
+        Select Case Convert.ToString(cmbFormat.SelectedItem)
             Case "Default - No Rounding"
                 rFormat = 0
             Case "Ignore Decimals"
