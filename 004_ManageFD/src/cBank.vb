@@ -250,9 +250,9 @@ Public Class cBank
                             bRetVal = True
 
                         Else
-                            ' Only rows with id 0 get a new id. A row whose uppercased name equals
-                            ' the stored name of bank 0 keeps id 0.
-                            If lBankId = 0 AndAlso UCase(sBankName) <> msGetBankNameAtZeroBankId Then ' New record 
+                            ' Only rows with id 0 get a new id. A row whose name matches the stored
+                            ' name of bank 0, ignoring case, keeps id 0.
+                            If lBankId = 0 AndAlso String.Compare(sBankName, msGetBankNameAtZeroBankId, True) <> 0 Then ' New record 
 
                                 ' increment a counter to generate new BankId which would be Max BankId Field Value + 1
                                 sMaxBankId = CStr(CDbl(sMaxBankId) + 1)
@@ -344,8 +344,10 @@ Public Class cBank
             sSql = "SELECT * FROM mst_BankBranch"
             moDatatable_BankBranch = New DataTable
             moDatatable_BankBranch = mGlobal.GetDataTableUsingDataReader(sSql, "BankBranch", msErrorMsg)
+            If moDatatable_BankBranch Is Nothing Then Throw New Exception(msErrorMsg)
         Catch ex As Exception
             mocException.HandleException(ex)
+            Throw
         End Try
     End Sub
 
@@ -390,6 +392,7 @@ Public Class cBank
         Dim lRecordAffected As Long = 0
         Dim iCount As Integer
         Dim bDataRaised As Boolean = False
+        Dim bDeleteFailed As Boolean = False
 
         Try
             msErrorMsg = ""
@@ -424,11 +427,12 @@ Public Class cBank
                                     sSql = "DELETE * FROM mst_Bank WHERE BankId = " & lToBeDeletedBankId
                                     lRecordAffected = oDatabase.ExecuteQuery(mCommonGlobals.CommandType.ExecuteNonQuery, sSql)
                                     If lRecordAffected > 0 AndAlso oDatabase.ErrorMsg = "" Then
-                                        ' bSaved is overwritten for each id, so the return value
-                                        ' reflects only the last id processed.
+                                        ' bSaved is overwritten for each id, but a failed delete
+                                        ' of any id is still reported at the end.
                                         bSaved = True
                                     Else
                                         bSaved = False
+                                        bDeleteFailed = True
                                         msErrorMsg = oDatabase.ErrorMsg
                                     End If
 
@@ -471,6 +475,7 @@ Public Class cBank
 
             ' A bank kept because it is in use is reported through NonDeletedBankName, not
             ' ErrorMsg.
+            If bDeleteFailed Then bSaved = False
             If bSaved = False AndAlso msErrorMsg = "" AndAlso msNonDeletedBankName = "" Then
                 msErrorMsg = "Error occurred while deleting details of Bank(s)."
             End If
