@@ -120,6 +120,7 @@ Public Class cCompany
             End If
 
             moDatatable_Companies = mGlobal.GetDataTableUsingDataReader(sSql, "Companies", msErrorMsg)
+            If moDatatable_Companies Is Nothing Then Exit Function
 
 
             ' All companies are loaded regardless of bGetAll. This snapshot backs the existence
