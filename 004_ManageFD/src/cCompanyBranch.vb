@@ -313,6 +313,7 @@ Public Class cCompanyBranch
 			mocException.HandleException(ex)
 		Finally
 			odatarow = Nothing
+			moDatatable_TrnDeposit = Nothing
 			ValidateData = bDataIsValid
 		End Try
 
@@ -409,6 +410,7 @@ Public Class cCompanyBranch
 		Dim sSql As String = ""
 		Dim bDeleted As Boolean = False
 		Dim lRecordsDeleted As Long
+		Dim bDeleteFailed As Boolean = False
 
 		Dim iCounter As Integer = 0
 		Dim bIsValidToDelete As Boolean = False
@@ -445,11 +447,12 @@ Public Class cCompanyBranch
 									sSql = "DELETE * FROM mst_companybranch WHERE CompanyBranchId = " & iCompanyBranchId
 									lRecordsDeleted = oDatabase.ExecuteQuery(BradeVik.mCommonGlobals.CommandType.ExecuteNonQuery, sSql)
 									If lRecordsDeleted > 0 AndAlso oDatabase.ErrorMsg = "" Then
-										' bDeleted is reassigned for every id, so the value
-										' returned belongs to the last id in the list.
+										' bDeleted is reassigned for every id; a failed delete of
+										' any id makes the call return False.
 										bDeleted = True
 									Else
 										bDeleted = False
+										bDeleteFailed = True
 										msErrorMsg = oDatabase.ErrorMsg
 									End If
 								Else
@@ -473,6 +476,9 @@ Public Class cCompanyBranch
 							bDeleted = True
 						End If
 					Next
+					If bDeleteFailed Then
+						bDeleted = False
+					End If
 
 				End If
 
