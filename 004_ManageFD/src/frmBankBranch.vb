@@ -457,10 +457,8 @@ Public Class frmBankBranch
                                     ' CellValidating.
                                     sMsg = Space(1)
                                 End If
-                                If grdBankBranch.SelectedCells.Count > 0 Then
-                                    grdBankBranch.FirstDisplayedScrollingRowIndex = grdBankBranch.SelectedCells(0).RowIndex
-                                    grdBankBranch.Item(1, grdBankBranch.SelectedCells(0).RowIndex).Selected = True
-                                End If
+                                grdBankBranch.FirstDisplayedScrollingRowIndex = iIndex
+                                grdBankBranch.Item(1, iIndex).Selected = True
 
                                 bSuccess = False
                             Else
@@ -1099,6 +1097,7 @@ Public Class frmBankBranch
                 End If
 
             Else
+                miSelectedRowsToDelete = miSelectedRowsToDelete - 1
                 bCanceled = True
             End If
 
@@ -1127,9 +1126,21 @@ Public Class frmBankBranch
 
     Private Sub cmbSelectBank_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbSelectBank.SelectedIndexChanged
 
-        ' Every bank switch clears the grid first. A bank id of 0 leaves the grid empty and
-        ' read-only.
+        ' Every bank switch clears the grid, after offering to save pending changes. A bank id of
+        ' 0 leaves the grid empty and read-only.
         If mbDataLoading = False Then
+
+            If mbChangesDone = True Then
+                If MessageBox.Show("Do you want to save the changes?", Application.ProductName, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
+                    If SaveBankBranch() = False Then
+                        ' The previous bank stays selected so its edits are kept.
+                        mbDataLoading = True
+                        cmbSelectBank.SelectedValue = mlBankId
+                        mbDataLoading = False
+                        Exit Sub
+                    End If
+                End If
+            End If
 
             mlBankId = CType(cmbSelectBank.SelectedValue, Long)
 
@@ -1146,6 +1157,8 @@ Public Class frmBankBranch
             Else
                 grdBankBranch.ReadOnly = True
             End If
+
+            ChangesDone(False)
 
         End If
 
