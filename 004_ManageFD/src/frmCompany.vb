@@ -487,6 +487,7 @@ Public Class frmCompany
                                 sMsg = Space(1)
                             End If
 
+                            grdCompany.Item(miTblCol_CompanyName, iCounter).Selected = True
                             If grdCompany.SelectedCells.Count > 0 Then
                                 grdCompany.FirstDisplayedScrollingRowIndex = grdCompany.SelectedCells(0).RowIndex
                                 grdCompany.Item(miTblCol_CompanyName, grdCompany.SelectedCells(0).RowIndex).Selected = True
@@ -496,10 +497,12 @@ Public Class frmCompany
 
                         ElseIf sFinancialStartDate <> "" AndAlso Not IsDate(sFinancialStartDate) Then
 
+                            sMsg = "Invalid Financial Start Date. Please enter a valid date."
                             bRetValue = False
 
                         ElseIf sFinancialEndDate <> "" AndAlso Not IsDate(sFinancialEndDate) Then
 
+                            sMsg = "Invalid Financial End Date. Please enter a valid date."
                             bRetValue = False
 
                         Else
@@ -1129,7 +1132,7 @@ Public Class frmCompany
                     mocCompany.CompanyIdsToDelete(1) = lCountryId
 
                     If DeleteCompany() Then
-                        Me.ChangesDone(False)
+                        Me.ChangesDone(mbChangesDone)
                     Else
                         bCancel = True
                     End If
@@ -1137,6 +1140,7 @@ Public Class frmCompany
                     Me.ChangesDone(False)
                 End If
             Else
+                miSelectedRowsToDelete = miSelectedRowsToDelete - 1
                 bCancel = True
             End If
 
