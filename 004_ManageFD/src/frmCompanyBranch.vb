@@ -1075,13 +1075,13 @@ Public Class frmCompanyBranch
                     ' Each stored row is deleted at once, one id per event, in slot 1.
                     mocCompanyBranch.CompanyBranchIdsToDelete(1) = lGrdRowIndex
                     If Me.DeleteCompanyBranch Then
-                        ChangesDone(False)
+                        ChangesDone(mbChangesDone)
                     Else
                         ' A failed delete cancels the removal, so the grid still shows the row.
                         bCancelDelete = True
                     End If
                 Else
-                    ChangesDone(False)
+                    ChangesDone(mbChangesDone)
                 End If
 
             Else
@@ -1111,6 +1111,16 @@ Public Class frmCompanyBranch
     Private Sub cmbSelectCompany_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbSelectCompany.SelectedIndexChanged
         If mbDataLoading = False Then
 
+            If mbChangesDone Then
+                Dim dr As DialogResult = MessageBox.Show("Do you want to save the changes?", Application.ProductName, MessageBoxButtons.YesNoCancel, MessageBoxIcon.Question)
+                If dr = Windows.Forms.DialogResult.Cancel OrElse (dr = Windows.Forms.DialogResult.Yes AndAlso Not SaveCompanyBranch()) Then
+                    mbDataLoading = True
+                    cmbSelectCompany.SelectedValue = mlCompanyId
+                    mbDataLoading = False
+                    Exit Sub
+                End If
+            End If
+
             mlCompanyId = cmbSelectCompany.SelectedValue
             ' The previous company's rows are cleared first, so a failed or skipped load leaves an
             ' empty grid.
@@ -1126,6 +1136,7 @@ Public Class frmCompanyBranch
             Else
                 grdCompanyBranch.ReadOnly = True
             End If
+            ChangesDone(False)
         End If
 
     End Sub
