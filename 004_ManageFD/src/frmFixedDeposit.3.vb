@@ -272,6 +272,10 @@ Partial Public Class frmFixedDeposit
                     MsgBox("First depositor and second depositor should be distinct ")
                     ValidData = False
                 End If
+                If ValidData And cmbFirstHolder.SelectedIndex = cmbThirdHolder.SelectedIndex Then
+                    MsgBox("First depositor and third depositor should be distinct ")
+                    ValidData = False
+                End If
                 If ValidData Then
                     ' The same position for second and third holder is allowed only when that
                     ' entry's second column is "N/A".
@@ -431,7 +435,7 @@ Partial Public Class frmFixedDeposit
                                 ValidData = False
                             End If
                             If ValidData Then
-                                If mocGlobalGen.CSng1(txtPrematureAmountRcvd.Text) = 0 Then
+                                If mocGlobalGen.CSng1(txtPrematureAmountRcvd.Text) <= 0 Then
                                     MsgBox("Amount received on premature closure should be >0 ")
                                     ValidData = False
                                 End If
@@ -484,7 +488,7 @@ Partial Public Class frmFixedDeposit
 
     ''' <summary>
     ''' Looks up the typed deposit number each time the field loses focus. Save stays disabled
-    ''' unless the number is new or the deposit was loaded for editing.
+    ''' unless the number is new or the deposit was loaded for editing or closing.
     ''' </summary>
     Private Sub txtOurFdNo_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles txtOurFdNo.Validating
         Dim loDeposit As New cDeposit
@@ -498,7 +502,7 @@ Partial Public Class frmFixedDeposit
             If msFdFormMode = FDMode_UI.CreateFD Then
                 MsgBox("FD already exists")
                 e.Cancel = True
-            ElseIf msFdFormMode = FDMode_UI.OpenFD Then
+            ElseIf msFdFormMode = FDMode_UI.OpenFD Or msFdFormMode = FDMode_UI.CloseFD Then
                 ' Loads the deposit only when its stored number matches the typed text exactly.
                 ' Otherwise focus stays in the field.
                 If loDeposit.OurFDNo = txtOurFdNo.Text Then
