@@ -87,6 +87,7 @@ Partial Public Class frmFixedDeposit
             chkIntonApplication.Checked = False
             If oDeposit.IntPercentOnApplication <> 0 Then
                 chkIntonApplication.Checked = True
+                txtIntOnApplication.Text = CStr(oDeposit.IntPercentOnApplication)
                 dtApplicationDate.Text = CStr(oDeposit.ApplicationDate)
             End If
 
