@@ -309,6 +309,7 @@ Public Class frmMasters
         Dim ocPPF As cPPF
         Dim iCntr As Integer = 0
         For iRowCount = iCntr To dtRows.Rows.Count - 1
+            If dtRows.Rows(iRowCount).RowState = DataRowState.Deleted Then Continue For
             If msFormMode = "P" Or msFormMode = "T" Then
                 ' Rate tables are read by ordinal: Item(0) is the effective date and Item(1) the
                 ' rate.
@@ -404,6 +405,10 @@ Public Class frmMasters
         Dim sMessage As String = ""
         Dim ocDatabase As BradeVik.cDatabase = Nothing
         Try
+            ' Commits any open cell edit into moRateDataTable so validation and the save see the
+            ' typed value.
+            If grdMasters.IsCurrentCellInEditMode Then grdMasters.EndEdit()
+            If grdMasters.IsCurrentRowDirty Then grdMasters.EndEdit()
             If ValidData() = False Then
                 ' RejectChanges discards every unsaved edit in the table, not only the row that
                 ' failed, and the function then returns False.
@@ -420,10 +425,6 @@ Public Class frmMasters
             InitializaDatabase(ocDatabase)
             ' If the connection does not open, nothing is saved and no message is shown here.
             If ocDatabase.OpenConnection = True Then
-                ' Commits any open cell edit into moRateDataTable so the save sees the typed
-                ' value.
-                If grdMasters.IsCurrentCellInEditMode Then grdMasters.EndEdit()
-                If grdMasters.IsCurrentRowDirty Then grdMasters.EndEdit()
                 ' Column 0 is the id for agents and depositors and the effective date for rates.
                 grdMasters.Sort(grdMasters.Columns(0), System.ComponentModel.ListSortDirection.Ascending)
                 ' msSql, the SELECT used at load, is passed along with the table.
