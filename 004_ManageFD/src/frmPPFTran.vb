@@ -206,9 +206,11 @@ Public Class frmPPFTran
 
             bSaved = ocPPF.SavePPFEntry()
 
-            btnSelectTransaction.Enabled = True
-            btnSave.Enabled = False
-            mbChangesMade = False
+            If bSaved = True Then
+                btnSelectTransaction.Enabled = True
+                btnSave.Enabled = False
+                mbChangesMade = False
+            End If
 
 
         Catch ex As Exception
