@@ -146,7 +146,7 @@ Public Class frmShowChart
 
     Private Sub CheckBox1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBox1.CheckedChanged
         Chart1.Series(0).IsValueShownAsLabel = CheckBox1.Checked
-        If msSeriesName1 <> "" Then
+        If msSeriesName1 <> "" And moChartData.Rows.Count > 0 Then
             Chart1.Series(1).IsValueShownAsLabel = CheckBox1.Checked
             Chart1.Series(2).IsValueShownAsLabel = CheckBox1.Checked
         End If
