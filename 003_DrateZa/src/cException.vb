@@ -34,7 +34,7 @@ Public Class cException
             ' InStr is 1-based. For "X: Boom" plus a line break and stack trace, it returns 4, so
             ' Substring(4 + 4 + 1) starts at 9, past the message and its two-character line break.
             nlenMsg = InStr(ex.ToString, ex.Message)
-            My.Application.Log.WriteException(ex, TraceEventType.Error, ex.ToString.Substring(nlenMsg + Len(ex.Message) + 1))
+            My.Application.Log.WriteException(ex, TraceEventType.Error, ex.ToString.Substring(Math.Min(nlenMsg + Len(ex.Message) + 1, Len(ex.ToString))))
         End If
     End Sub
 
