@@ -322,6 +322,7 @@ Public Class cLookup
                 End If
             End If
 
+            If oLookup IsNot Nothing Then oLookup.Dispose()
             oLookup = Nothing
             ' The form is released here, so each cLookup instance shows the dialog once. A later
             ' ShowLookup call ends in the Catch below and returns False.
