@@ -323,6 +323,7 @@ Public Class cCompany
             mocException.HandleException(excep)
         Finally
             drowData = Nothing
+            moDatatable_CompanyBranch = Nothing
             ValidateData = bIsValid
         End Try
     End Function
@@ -371,8 +372,10 @@ Public Class cCompany
             sSql = "select * from mst_companybranch"
             moDatatable_CompanyBranch = New DataTable
             moDatatable_CompanyBranch = mGlobal.GetDataTableUsingDataReader(sSql, "companybranch", msErrorMsg)
+            If moDatatable_CompanyBranch Is Nothing Then Throw New Exception(msErrorMsg)
         Catch excep As Exception
             mocException.HandleException(excep)
+            Throw
         End Try
     End Sub
 
@@ -433,6 +436,7 @@ Public Class cCompany
         Dim oDb As BradeVik.cDatabase = Nothing
         Dim bConnFromOutside As Boolean = False, bDataIsAvailable As Boolean = False
         Dim lRowsAffected As Long = 0, lCompanyId As Long = 0
+        Dim bDeleteFailed As Boolean = False
 
         Try
             msErrorMsg = ""
@@ -451,8 +455,8 @@ Public Class cCompany
                 bConnFromOutside = mGlobal.OpenConnection(oDb, msErrorMsg)
                 If bConnFromOutside = True Then
 
-                    ' bOKToDelete is overwritten on each pass, so the return value reflects only
-                    ' the last id in the list.
+                    ' bOKToDelete is overwritten on each pass, but a failed delete of any id is
+                    ' still reported at the end.
                     For lCtr As Integer = 0 To mlaCompanyIdsToDelete.Length - 1
 
                         lCompanyId = 0
@@ -474,6 +478,7 @@ Public Class cCompany
                                         bOKToDelete = True
                                     Else
                                         bOKToDelete = False
+                                        bDeleteFailed = True
                                         msErrorMsg = oDb.ErrorMsg
                                     End If
                                 Else
@@ -510,6 +515,7 @@ Public Class cCompany
 
             ' When companies were kept because branches use them, no generic error is set, so the
             ' caller can show NonDeletedCompanies instead.
+            If bDeleteFailed Then bOKToDelete = False
             If bOKToDelete = False AndAlso msErrorMsg = "" AndAlso msNonDeletedCompanies = "" Then msErrorMsg = "Error occurred while deleting Company(s)."
 
             ' The branch table and the id list are cleared after every call, so the next delete
