@@ -383,8 +383,10 @@ Public Class cBankBranch
             sSQL = "select * from trn_deposit"
             moDatatable_TrnDeposit = New DataTable
             moDatatable_TrnDeposit = mGlobal.GetDataTableUsingDataReader(sSQL, "BankBranch", msErrorMsg)
+            If moDatatable_TrnDeposit Is Nothing Then Throw New Exception(msErrorMsg)
         Catch ex As Exception
             mocException.HandleException(ex)
+            Throw
         End Try
     End Sub
 

@@ -364,10 +364,12 @@ Public Class cCompanyBranch
 
 			moDatatable_TrnDeposit = New DataTable
 			moDatatable_TrnDeposit = GetDataTableUsingDataReader(sSql, "companybranch", msErrorMsg)
+			If moDatatable_TrnDeposit Is Nothing Then Throw New Exception(msErrorMsg)
 
 
 		Catch ex As Exception
 			mocException.HandleException(ex)
+			Throw
 		End Try
 	End Sub
 	Private Function CheckCompanyBranchExists(ByVal iCompanyBranchId As Integer) As Boolean
