@@ -232,8 +232,7 @@ Public Class cBankBranch
             If bTableHasRows Then    'updated on 13/09/2010
                 sMaxBankBranchCode = GetMaxBankId()
                 lCount = 0
-                ' Deposits are loaded once per instance here. Later validations reuse the same
-                ' table until DeleteBankBranch clears it.
+                ' Deposits are loaded once per validation and cleared when it ends.
                 If moDatatable_TrnDeposit Is Nothing Then
                     GetDatatable_TrnDeposit()
                 End If
@@ -336,6 +335,7 @@ Public Class cBankBranch
             mocException.HandleException(ex)                                        'Handle exception
         Finally                                                                         'Finally block starts here
             oDataRow = Nothing
+            moDatatable_TrnDeposit = Nothing
             ValidateData = bValidated                                                    'Returns validation result
         End Try                                                                         'End Try
     End Function                                                                    'Function ValidateData Ends
@@ -445,6 +445,7 @@ Public Class cBankBranch
         Dim lCount As Long = 0                                              'Stores count
         Dim lBankBranchId As Integer = 0                           'Variable to hold bank branch id to delete
         Dim bFlag As Boolean = False
+        Dim bDeleteFailed As Boolean = False
         Dim iIndex As Integer
         Try
             msErrorMsg = ""
@@ -472,12 +473,13 @@ Public Class cBankBranch
                                 If CheckUsedInTransaction(lBankBranchId) = False Then 'Checks whether given bank branch id is used in transaction or not
                                     sSQL = "DELETE * FROM " & msTblName_BankBranch & " WHERE " & msTblColName_BankBranchId & " = " & lBankBranchId     'Sql statement to delete
                                     lCount = odatabase.ExecuteQuery(BradeVik.mCommonGlobals.CommandType.ExecuteNonQuery, sSQL)                         'Executes query
-                                    ' bReturn is set again for each ID. The value returned
-                                    ' reflects the last ID handled.
+                                    ' bReturn is set again for each ID, but a failed delete
+                                    ' of any ID is still reported at the end.
                                     If lCount > 0 AndAlso odatabase.ErrorMsg = "" Then      'Checks records are deleted or not
                                         bReturn = True                                      'Records are deleted
                                     Else                                                    'Otherwise
                                         bReturn = False                                     'Record is not deleted
+                                        bDeleteFailed = True
                                         msErrorMsg = odatabase.ErrorMsg                         'Sets error message
                                     End If                                                  'If lCount > 0 AndAlso odatabase.ErrorMsg = "" ends
                                 Else                                                        'Otherwise user can not delete bank branch
@@ -512,6 +514,7 @@ Public Class cBankBranch
             End If                                                                      'if bDBOpened ends
             ' No general error text is set when the non-deleted list has names. The caller can
             ' then show which branches are still used by deposits instead of a generic failure.
+            If bDeleteFailed Then bReturn = False
             If bReturn = False AndAlso msErrorMsg = "" AndAlso msNonDeletedBankBranches = "" Then msErrorMsg = "Error occurred while deleting Bank(s)." 'Error message
             moDatatable_TrnDeposit = Nothing
             ' The ID list and the deposit table are cleared after every call, so callers must set
