@@ -1086,14 +1086,14 @@ Public Class frmBankBranch
                     ' The id goes in slot 1 of mocBankBranch, so each call deletes one branch.
                     mocBankBranch.BankBranchIdsToDelete(1) = lCode
                     If DeleteBankBranch() Then
-                        ChangesDone(False)
+                        ChangesDone(mbChangesDone)
                     Else
                         ' A failed delete cancels the removal, so the row stays on screen and is
                         ' deselected.
                         bCanceled = True
                     End If
                 Else
-                    ChangesDone(False)
+                    ChangesDone(mbChangesDone)
                 End If
 
             Else

@@ -850,7 +850,7 @@ Public Class frmBanks
                 If lBankId > 0 Then
                     mocBank.BankIdsToDelete(1) = lBankId
                     If DeleteBank() Then
-                        Call ChangesDone(False)
+                        Call ChangesDone(mbChangesDone)
                     Else
                         bCancel = True
                     End If
@@ -859,9 +859,10 @@ Public Class frmBanks
                     If UCase(Trim(Convert.ToString(grdBanks.Rows(e.Row.Index).Cells(miTblCol_BankName).Value))) = UCase(mocBank.GetBankNameAtZeroBankId()) Then
                         bCancel = True
                     End If
-                    Call ChangesDone(False)
+                    Call ChangesDone(mbChangesDone)
                 End If
             Else
+                miSelectedRowsToDelete = miSelectedRowsToDelete - 1
                 bCancel = True
             End If
 
