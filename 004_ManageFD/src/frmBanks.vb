@@ -331,6 +331,7 @@ Public Class frmBanks
                         sBankDesc = Trim(Convert.ToString(grdBanks.Item(miTblCol_BankName, j).EditedFormattedValue))
                         If sBankDesc <> "" AndAlso CheckDuplicateBankDesc(j, sBankDesc) Then
                             sMsg = "Duplicate Bank Name. Please enter another Name."
+                            grdBanks.Item(miTblCol_BankName, j).Selected = True
                             If grdBanks.SelectedCells.Count > 0 Then
                                 grdBanks.FirstDisplayedScrollingRowIndex = grdBanks.SelectedCells(0).RowIndex
                                 grdBanks.Item(miTblCol_BankName, grdBanks.SelectedCells(0).RowIndex).Selected = True

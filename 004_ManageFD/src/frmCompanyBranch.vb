@@ -451,6 +451,7 @@ Public Class frmCompanyBranch
                                 sMsg = Space(1)
                             End If
 
+                            grdCompanyBranch.Item(1, iGridCtr).Selected = True
                             If grdCompanyBranch.SelectedCells.Count > 0 Then
                                 grdCompanyBranch.FirstDisplayedScrollingRowIndex = grdCompanyBranch.SelectedCells(0).RowIndex
                                 grdCompanyBranch.Item(1, grdCompanyBranch.SelectedCells(0).RowIndex).Selected = True
