@@ -565,7 +565,7 @@ Public Class frmBanks
 
         Try
             ' While Escape is pending no duplicate check runs; validation is just cancelled.
-            If mbESCPressedOnGrid = False Then 'Issue No.0000336
+            If mbESCPressedOnGrid = False Then
                 If Not grdBanks.CurrentCell Is Nothing Then
                     iCurColIndex = grdBanks.CurrentCell.ColumnIndex
                     iCurRowIndex = grdBanks.CurrentCell.RowIndex
