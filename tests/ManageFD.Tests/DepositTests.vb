@@ -2,7 +2,7 @@ Imports System.IO
 Imports System.Reflection
 Imports ManageFD
 
-Public Class SlipTests
+Public Class DepositTests
 
     Private Shared Function NewDeposit(ByVal sPayable As String, ByVal iMonths As Integer) As cDeposit
         Dim oDeposit As New cDeposit
