@@ -71,7 +71,7 @@ Public Class frmBankBranch
 
             Else
 
-                sCheck = Trim(Convert.ToString(grdBankBranch.Rows(iRow).Cells(1).Value))
+                sCheck = Trim(Convert.ToString(grdBankBranch.Rows(iRow).Cells(miTblCol_BankBranchName).Value))
 
                 If sCheck <> "" Then
 
@@ -327,13 +327,13 @@ Public Class frmBankBranch
                 grdBankBranch.Columns(miTblCol_BankId).Visible = False
                 grdBankBranch.Columns(miTblCol_AccountNo).Visible = False
 
-                grdBankBranch.Columns(1).HeaderText = "* Branch Name"
+                grdBankBranch.Columns(miTblCol_BankBranchName).HeaderText = "* Branch Name"
 
-                grdBankBranch.Columns(2).HeaderText = "Address"
+                grdBankBranch.Columns(miTblCol_BankBranchAddress).HeaderText = "Address"
 
-                grdBankBranch.Columns(3).HeaderText = "Phone"
+                grdBankBranch.Columns(miTblCol_BankBranchPhone).HeaderText = "Phone"
 
-                grdBankBranch.Columns(4).HeaderText = "Email"
+                grdBankBranch.Columns(miTblCol_BankBranchEmail).HeaderText = "Email"
 
                 grdBankBranch.Columns(miTblCol_BankBranchName).Width = 100
                 grdBankBranch.Columns(miTblCol_BankBranchAddress).Width = 220
@@ -413,7 +413,7 @@ Public Class frmBankBranch
                     End If
 
                     ' Rows are checked in ascending Branch Name order.
-                    grdBankBranch.Sort(grdBankBranch.Columns(1), System.ComponentModel.ListSortDirection.Ascending)
+                    grdBankBranch.Sort(grdBankBranch.Columns(miTblCol_BankBranchName), System.ComponentModel.ListSortDirection.Ascending)
 
                     If Not (grdBankBranch.CurrentRow Is Nothing) AndAlso Not (grdBankBranch.CurrentCell Is Nothing) Then
                         grdBankBranch.CurrentRow.Cells(grdBankBranch.CurrentCell.ColumnIndex).Value = grdBankBranch.CurrentCell.Value
@@ -435,7 +435,7 @@ Public Class frmBankBranch
                         sCheck = ""
                         ' EditedFormattedValue also picks up text typed into a cell that has not
                         ' yet been committed.
-                        sCheck = Trim(Convert.ToString(grdBankBranch.Item(1, iIndex).EditedFormattedValue))
+                        sCheck = Trim(Convert.ToString(grdBankBranch.Item(miTblCol_BankBranchName, iIndex).EditedFormattedValue))
                         If sCheck = "" Then
                             lRecordsFound = lRecordsFound + 1
                             ' A row without a name keeps no address, phone, e-mail or bank id.
@@ -458,7 +458,7 @@ Public Class frmBankBranch
                                     sMsg = Space(1)
                                 End If
                                 grdBankBranch.FirstDisplayedScrollingRowIndex = iIndex
-                                grdBankBranch.Item(1, iIndex).Selected = True
+                                grdBankBranch.Item(miTblCol_BankBranchName, iIndex).Selected = True
 
                                 bSuccess = False
                             Else
@@ -509,7 +509,7 @@ Public Class frmBankBranch
 
             If ValidateData() Then
 
-                grdBankBranch.Sort(grdBankBranch.Columns(1), System.ComponentModel.ListSortDirection.Ascending)
+                grdBankBranch.Sort(grdBankBranch.Columns(miTblCol_BankBranchName), System.ComponentModel.ListSortDirection.Ascending)
 
                 If mocBankBranch.SaveBankBranch = True Then
                     bSuccess = True
@@ -551,7 +551,7 @@ Public Class frmBankBranch
                         sCheck = ""
                         ' Other rows are read through their committed Value, not the text being
                         ' edited.
-                        sCheck = Trim(Convert.ToString(grdBankBranch.Rows(iIndex).Cells(1).Value))
+                        sCheck = Trim(Convert.ToString(grdBankBranch.Rows(iIndex).Cells(miTblCol_BankBranchName).Value))
 
                         If String.Compare(Trim(sCodeToCheck), Trim(sCheck), True) = 0 Then
                             bDuplicate = True
@@ -729,7 +729,7 @@ Public Class frmBankBranch
                     iCounter = iCounter + 1
 
                     iSelectedRow = grdBankBranch.SelectedRows(iIndex).Index
-                    mocBankBranch.BankBranchIdsToDelete(iCounter) = mocGlobalGen.CInt1(Convert.ToString(grdBankBranch.Rows(iSelectedRow).Cells(0).Value))
+                    mocBankBranch.BankBranchIdsToDelete(iCounter) = mocGlobalGen.CInt1(Convert.ToString(grdBankBranch.Rows(iSelectedRow).Cells(miTblCol_BankBranchId).Value))
 
                 Next
 
@@ -830,10 +830,10 @@ Public Class frmBankBranch
                         Else
                             ' Clearing the name blanks address, phone, e-mail and bank id in the
                             ' same row, which matches ValidateData.
-                            grdBankBranch.Rows(iRow).Cells(2).Value = ""
-                            grdBankBranch.Rows(iRow).Cells(3).Value = ""
-                            grdBankBranch.Rows(iRow).Cells(4).Value = ""
-                            grdBankBranch.Rows(iRow).Cells(6).Value = ""
+                            grdBankBranch.Rows(iRow).Cells(miTblCol_BankBranchAddress).Value = ""
+                            grdBankBranch.Rows(iRow).Cells(miTblCol_BankBranchPhone).Value = ""
+                            grdBankBranch.Rows(iRow).Cells(miTblCol_BankBranchEmail).Value = ""
+                            grdBankBranch.Rows(iRow).Cells(miTblCol_BankId).Value = ""
                         End If
 
                     End If
@@ -842,7 +842,7 @@ Public Class frmBankBranch
                     ' gave it.
                     If iRow = grdBankBranch.Rows.Count - 1 AndAlso iRow > 0 Then
 
-                        sCheck = Trim(Convert.ToString(grdBankBranch.Item(1, iRow).EditedFormattedValue))
+                        sCheck = Trim(Convert.ToString(grdBankBranch.Item(miTblCol_BankBranchName, iRow).EditedFormattedValue))
                         If sCheck = "" Then
                             grdBankBranch.Item(miTblCol_BankBranchId, iRow).Value = ""
                         End If
@@ -1022,7 +1022,7 @@ Public Class frmBankBranch
                         iRow = grdBankBranch.SelectedRows(iIndex).Index
 
                         ' Delete is offered only if at least one selected row has a name.
-                        If Trim(Convert.ToString(grdBankBranch.Rows(iRow).Cells(1).FormattedValue)) <> "" Then
+                        If Trim(Convert.ToString(grdBankBranch.Rows(iRow).Cells(miTblCol_BankBranchName).FormattedValue)) <> "" Then
                             bOK = True
                             Exit For
                         End If

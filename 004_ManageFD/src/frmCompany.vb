@@ -78,7 +78,7 @@ Public Class frmCompany
                 End If
             Else
 
-                sCellValue = Trim(Convert.ToString(grdCompany.Rows(iRowIndex).Cells(1).Value))
+                sCellValue = Trim(Convert.ToString(grdCompany.Rows(iRowIndex).Cells(miTblCol_CompanyName).Value))
 
                 If sCellValue <> "" Then
 
@@ -131,7 +131,7 @@ Public Class frmCompany
                     End If
                 End If
             Else
-                sCellValue = Trim(Convert.ToString(grdCompany.Rows(iRowIndex).Cells(1).Value))
+                sCellValue = Trim(Convert.ToString(grdCompany.Rows(iRowIndex).Cells(miTblCol_CompanyName).Value))
 
                 If sCellValue <> "" Then
 
@@ -610,7 +610,7 @@ Public Class frmCompany
 
                     If iCounter <> iCurrentRowIndex Then
                         sCode = ""
-                        sCode = Trim(Convert.ToString(grdCompany.Rows(iCounter).Cells(1).Value))
+                        sCode = Trim(Convert.ToString(grdCompany.Rows(iCounter).Cells(miTblCol_CompanyName).Value))
 
                         If String.Compare(Trim(sCodeToCheck), Trim(sCode), True) = 0 Then
                             bRetValue = True
@@ -761,7 +761,7 @@ Public Class frmCompany
                     iIndex = grdCompany.SelectedRows(icount).Index
                     ' Selected ids go into Item from index 1 upward, one for each row; two rows
                     ' fill Item(1) and Item(2).
-                    mocCompany.CompanyIdsToDelete(iInitParameter) = mocGlobalGen.CLng1(Convert.ToString(grdCompany.Rows(iIndex).Cells(0).Value))
+                    mocCompany.CompanyIdsToDelete(iInitParameter) = mocGlobalGen.CLng1(Convert.ToString(grdCompany.Rows(iIndex).Cells(miTblCol_CompanyId).Value))
 
                 Next
 
@@ -1052,7 +1052,7 @@ Public Class frmCompany
                         iRow = grdCompany.SelectedRows(iCnt).Index
                         ' A selected row counts only if its name (column 1) is not blank.
                         ' Selecting just the empty new-row line therefore leaves Delete disabled.
-                        If Trim(Convert.ToString(grdCompany.Rows(iRow).Cells(1).FormattedValue)) <> "" Then
+                        If Trim(Convert.ToString(grdCompany.Rows(iRow).Cells(miTblCol_CompanyName).FormattedValue)) <> "" Then
                             bCellDisplay = True
                             Exit For
                         End If
@@ -1121,7 +1121,7 @@ Public Class frmCompany
             If moDialogResult = Windows.Forms.DialogResult.Yes Then
 
                 lCountryId = 0
-                lCountryId = mocGlobalGen.CLng1(Convert.ToString(grdCompany.Rows(e.Row.Index).Cells(0).Value))
+                lCountryId = mocGlobalGen.CLng1(Convert.ToString(grdCompany.Rows(e.Row.Index).Cells(miTblCol_CompanyId).Value))
                 miSelectedRowsToDelete = miSelectedRowsToDelete - 1
 
                 ' Only a positive id is passed to DeleteCompany. A row without one is simply
