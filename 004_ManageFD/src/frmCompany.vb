@@ -1101,7 +1101,7 @@ Public Class frmCompany
     ''' -----------------------------------------------------------------------------------------------
     Private Sub grdCompany_UserDeletingRow(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowCancelEventArgs) Handles grdCompany.UserDeletingRow
 
-        Dim lCountryId As Long = 0
+        Dim lCompanyId As Long = 0
         Dim sMsg As String = ""
         Dim bCancel As Boolean = False
 
@@ -1120,16 +1120,16 @@ Public Class frmCompany
 
             If moDialogResult = Windows.Forms.DialogResult.Yes Then
 
-                lCountryId = 0
-                lCountryId = mocGlobalGen.CLng1(Convert.ToString(grdCompany.Rows(e.Row.Index).Cells(miTblCol_CompanyId).Value))
+                lCompanyId = 0
+                lCompanyId = mocGlobalGen.CLng1(Convert.ToString(grdCompany.Rows(e.Row.Index).Cells(miTblCol_CompanyId).Value))
                 miSelectedRowsToDelete = miSelectedRowsToDelete - 1
 
                 ' Only a positive id is passed to DeleteCompany. A row without one is simply
                 ' removed from the grid.
-                If lCountryId > 0 Then
+                If lCompanyId > 0 Then
                     ' A single id goes in Item(1). mnuDelete_Click fills Item from 1 upward when
                     ' several companies are deleted together.
-                    mocCompany.CompanyIdsToDelete(1) = lCountryId
+                    mocCompany.CompanyIdsToDelete(1) = lCompanyId
 
                     If DeleteCompany() Then
                         Me.ChangesDone(mbChangesDone)
