@@ -230,7 +230,7 @@ Public Class cBankBranch
                 End If
             End If
             If bTableHasRows Then    'updated on 13/09/2010
-                sMaxBankBranchCode = GetMaxBankId()
+                sMaxBankBranchCode = GetMaxBankBranchId()
                 lCount = 0
                 ' Deposits are loaded once per validation and cleared when it ends.
                 If moDatatable_TrnDeposit Is Nothing Then
@@ -528,7 +528,7 @@ Public Class cBankBranch
     ''' Returns the highest BranchId in mst_BankBranch, used as the base for numbering new branches
     ''' in ValidateData.
     ''' </summary>
-    Private Function GetMaxBankId() As Integer
+    Private Function GetMaxBankBranchId() As Integer
         Dim sSQL As String = ""
         Dim bDBOpened As Boolean = False
         Dim odatabase As BradeVik.cDatabase = Nothing
@@ -548,7 +548,7 @@ Public Class cBankBranch
                 odatabase.CloseConnection()
                 bDBOpened = False
             End If
-            GetMaxBankId = lCodeMax
+            GetMaxBankBranchId = lCodeMax
         End Try
     End Function
 

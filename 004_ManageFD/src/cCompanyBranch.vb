@@ -203,7 +203,7 @@ Public Class cCompanyBranch
 			' An empty or missing table is never valid, so saving it returns False.
 			If bFromDatatable Then
 				' To get the max branch id
-				sNewCompanyBranchId = GetMaxCompanyId()
+				sNewCompanyBranchId = GetMaxCompanyBranchId()
 
 				lCurrentRetRow = 0
 
@@ -503,8 +503,8 @@ Public Class cCompanyBranch
 			DeleteCompanyBranch = bDeleted
 		End Try
 	End Function
-	Private Function GetMaxCompanyId() As Integer
-		Dim iCompanyId As Integer = 0
+	Private Function GetMaxCompanyBranchId() As Integer
+		Dim iCompanyBranchId As Integer = 0
 		Dim bConnectionOpened As Boolean = False
 		Dim sSql As String = ""
 		Dim oDatabase As BradeVik.cDatabase = Nothing
@@ -515,7 +515,7 @@ Public Class cCompanyBranch
 			sSql = "SELECT MAX(CompanyBranchId) FROM mst_companybranch"
 			bConnectionOpened = OpenConnection(oDatabase, msErrorMsg)
 			If bConnectionOpened Then
-				iCompanyId = moGlobalGen.CInt1("" & oDatabase.ExecuteQuery(BradeVik.mCommonGlobals.CommandType.ExecuteScalar, sSql))
+				iCompanyBranchId = moGlobalGen.CInt1("" & oDatabase.ExecuteQuery(BradeVik.mCommonGlobals.CommandType.ExecuteScalar, sSql))
 			End If
 		Catch ex As Exception
 			mocException.HandleException(ex)
@@ -524,7 +524,7 @@ Public Class cCompanyBranch
 				oDatabase.CloseConnection()
 				bConnectionOpened = False
 			End If
-			GetMaxCompanyId = iCompanyId
+			GetMaxCompanyBranchId = iCompanyBranchId
 		End Try
 	End Function
 	Public Sub New()
