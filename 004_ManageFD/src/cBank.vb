@@ -342,7 +342,6 @@ Public Class cBank
         Try
             moDatatable_BankBranch = Nothing
             sSql = "SELECT * FROM mst_BankBranch"
-            moDatatable_BankBranch = New DataTable
             moDatatable_BankBranch = mGlobal.GetDataTableUsingDataReader(sSql, "BankBranch", msErrorMsg)
             If moDatatable_BankBranch Is Nothing Then Throw New Exception(msErrorMsg)
         Catch ex As Exception

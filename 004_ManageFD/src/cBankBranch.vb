@@ -381,7 +381,6 @@ Public Class cBankBranch
         Try
             moDatatable_TrnDeposit = Nothing
             sSQL = "select * from trn_deposit"
-            moDatatable_TrnDeposit = New DataTable
             moDatatable_TrnDeposit = mGlobal.GetDataTableUsingDataReader(sSQL, "BankBranch", msErrorMsg)
             If moDatatable_TrnDeposit Is Nothing Then Throw New Exception(msErrorMsg)
         Catch ex As Exception

@@ -370,7 +370,6 @@ Public Class cCompany
         Try
             moDatatable_CompanyBranch = Nothing
             sSql = "select * from mst_companybranch"
-            moDatatable_CompanyBranch = New DataTable
             moDatatable_CompanyBranch = mGlobal.GetDataTableUsingDataReader(sSql, "companybranch", msErrorMsg)
             If moDatatable_CompanyBranch Is Nothing Then Throw New Exception(msErrorMsg)
         Catch excep As Exception

@@ -362,7 +362,6 @@ Public Class cCompanyBranch
 			moDatatable_TrnDeposit = Nothing
 			sSql = "select * from trn_deposit"
 
-			moDatatable_TrnDeposit = New DataTable
 			moDatatable_TrnDeposit = GetDataTableUsingDataReader(sSql, "companybranch", msErrorMsg)
 			If moDatatable_TrnDeposit Is Nothing Then Throw New Exception(msErrorMsg)
 

@@ -226,7 +226,6 @@ Partial Public Class frmFixedDeposit
         moAgentDataTable = Nothing
         Try
             If oAgent.GetAgents(True) = True Then
-                moAgentDataTable = New DataTable
                 moAgentDataTable = oAgent.Datatable_Agents
                 FillCombo(cmbAgent, moAgentDataTable)
             End If
@@ -244,7 +243,6 @@ Partial Public Class frmFixedDeposit
         mobankDataTable = Nothing
         Try
             If oBank.GetBanks(True) = True Then
-                mobankDataTable = New DataTable
                 mobankDataTable = oBank.Datatable_Banks
                 FillCombo(cmbFDPaidFromBank, mobankDataTable)
             End If
@@ -262,7 +260,6 @@ Partial Public Class frmFixedDeposit
         mobankDataTable = Nothing
         Try
             If oBank.GetBanks(True) = True Then
-                mobankDataTable = New DataTable
                 mobankDataTable = oBank.Datatable_Banks
                 FillCombo(cmbIntPayableToBank, mobankDataTable)
             End If
@@ -284,7 +281,6 @@ Partial Public Class frmFixedDeposit
 
         Try
             If oCompany.GetCompanies(True) = True Then
-                moCompaniesDataTable = New DataTable
                 moCompaniesDataTable = oCompany.Datatable_Companies
                 FillCombo(cmbCompany, moCompaniesDataTable)
             End If
@@ -395,7 +391,6 @@ Partial Public Class frmFixedDeposit
         Try
             oCompanyBranches.CompanyIdToGet = iCompanyId
             If oCompanyBranches.GetCompanyBranches(True) = True Then
-                oDatatable = New DataTable
                 oDatatable = oCompanyBranches.Datatable_CompanyBranches
                 FillCombo(cmbBranchofCompany, oDatatable)
             End If
@@ -433,7 +428,6 @@ Partial Public Class frmFixedDeposit
         Try
             oBankBranches.BankIdToGet = iBankId
             If oBankBranches.GetBankBranches(True) = True Then
-                oDatatable = New DataTable
                 oDatatable = oBankBranches.Datatable_BankBranches
                 FillCombo(cmbBankBrnach, oDatatable)
             End If
