@@ -301,7 +301,7 @@ Public Class cReportSetup
                     '**** Get Header Font Name
                     ReadFromConfig(msKeyHeaderFontName, sValue)
                     If (sValue <> "") Then
-                        sFontName = CStr(sValue)
+                        sFontName = sValue
                     End If
                     '**** Get Font size
                     ReadFromConfig(msKeyHeaderFontSize, sValue)
@@ -314,7 +314,7 @@ Public Class cReportSetup
                     '**** Get Font Style
                     ReadFromConfig(msKeyHeaderFontStyle, sValue)
                     If (sValue <> "") Then
-                        sFontStyleValue = CStr(sValue)
+                        sFontStyleValue = sValue
                     End If
                     'Font Name and Size both should not empty
                     If (sFontName = "" Or CInt(iFontSize) = 0) Then
@@ -341,7 +341,7 @@ Public Class cReportSetup
                     '**** Get Detail Font Name
                     ReadFromConfig(msKeyDetailFontName, sValue)
                     If (sValue <> "") Then
-                        sFontName = CStr(sValue)
+                        sFontName = sValue
                     End If
                     '**** Get Font size
                     ReadFromConfig(msKeyDetailFontSize, sValue)
@@ -351,7 +351,7 @@ Public Class cReportSetup
                     '**** Get Font Style
                     ReadFromConfig(msKeyDetailFontStyle, sValue)
                     If (sValue <> "") Then
-                        sFontStyleValue = CStr(sValue)
+                        sFontStyleValue = sValue
                     End If
                     'Font Name and Size both shoud not be empty
                     If (sFontName = "" Or CInt(iFontSize) = 0) Then
