@@ -98,10 +98,10 @@ Public Class frmLangMaint
                     mobjLangMaint.Date(drRow("ID")) = drRow("Date")
                 Next
             End If
-            ' Row states are cleared before the file write, so rows saved here are not offered
-            ' again on the next save.
-            mobjLangMaint.mFillDataTable.AcceptChanges()
+            ' Row states are cleared once the file is written, so rows saved here are not offered
+            ' again on the next save, and a failed write leaves them pending.
             If bChanged Then mobjLangMaint.SaveLanguageFile()
+            mobjLangMaint.mFillDataTable.AcceptChanges()
             mbSaveFile = True
 
         Catch ex As Exception

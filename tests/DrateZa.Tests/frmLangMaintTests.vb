@@ -81,6 +81,10 @@ Public Class frmLangMaintTests
             Assert.Contains("APPENG.LANG Version: 1", FieldOf(Of Label)(ofrm, "_lblVersion").Text)
 
             CType(grd.DataSource, DataTable).Rows(1)("Message") = "Second, edited"
+            ' A write that fails leaves the edit pending for the next save.
+            Directory.Move(sPath, sPath & "-away")
+            GetType(frmLangMaint).GetMethod("SaveLangFile", Flags).Invoke(ofrm, Nothing)
+            Directory.Move(sPath & "-away", sPath)
             GetType(frmLangMaint).GetMethod("SaveLangFile", Flags).Invoke(ofrm, Nothing)
             ofrm.Hide()
         End Using
