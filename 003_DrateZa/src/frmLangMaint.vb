@@ -1019,6 +1019,8 @@ Public Class frmLangMaint
         Dim sProgramId As String
         Dim objLangMaint As ClsLangMaint
         Dim drRow As DataRow
+        Dim drAdded() As DataRow
+        Dim drModified() As DataRow
 
         Try
 
@@ -1049,6 +1051,8 @@ Public Class frmLangMaint
                     mobjLangMaint.mFillDataTable.Columns(1).ReadOnly = False
 
                     If objLangMaint.LoadLanguageFileNewFormat Then
+                        drAdded = mobjLangMaint.mFillDataTable.Select("", "", DataViewRowState.Added)
+                        drModified = mobjLangMaint.mFillDataTable.Select("", "", DataViewRowState.ModifiedCurrent)
 
                         If objLangMaint.MessageCount > mobjLangMaint.MessageCount Then
                             ' The For bound is evaluated once, so the number of rows added is
@@ -1085,8 +1089,15 @@ Public Class frmLangMaint
                         mobjLangMaint.mFillDataTable.Columns(miCompMessage).ReadOnly = True
                         grdLanguage.Columns(miCompMessage).ReadOnly = True
                         ' Accepting here keeps the copied compare data and padded rows from
-                        ' counting as user edits in the save prompts.
+                        ' counting as user edits in the save prompts. Rows the user added or
+                        ' edited before stay pending.
                         mobjLangMaint.mFillDataTable.AcceptChanges()
+                        For Each drRow In drAdded
+                            drRow.SetAdded()
+                        Next
+                        For Each drRow In drModified
+                            drRow.SetModified()
+                        Next
                         grdLanguage.DataSource = mobjLangMaint.mFillDataTable
 
                         grdLanguage.Refresh()

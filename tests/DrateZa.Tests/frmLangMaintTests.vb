@@ -124,6 +124,8 @@ Public Class frmLangMaintTests
         Using ofrm As New frmLangMaint
             ofrm.Show()
             ReadFile(ofrm, "APP", "ENG", sPath, False)
+            ' An edit not yet saved stays pending through the compare.
+            CType(FieldOf(Of DataGridView)(ofrm, "_grdLanguage").DataSource, DataTable).Rows(1)("Message") = "ENG 2 edited"
             Using oTimer As Timer = AnswerDialogs(ofrm, Path.Combine(sPath, "APPFRE.lang"))
                 FieldOf(Of ToolStripMenuItem)(ofrm, "_OpenCompareFileToolStripMenuItem").PerformClick()
             End Using
@@ -137,6 +139,7 @@ Public Class frmLangMaintTests
 
         Dim oRead As ClsLangMaint = Reload(sPath, "APP", "ENG")
         Assert.Equal(7, oRead.MessageCount)
+        Assert.Equal("ENG 2 edited", oRead.GetLanguageString("2"))
         Assert.Equal("ENG 4", oRead.GetLanguageString("4"))
         Assert.Equal("ENG 6", oRead.GetLanguageString("6"))
         Assert.Equal("", oRead.GetLanguageString("7"))
