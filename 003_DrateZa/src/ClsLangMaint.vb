@@ -204,6 +204,12 @@ Public Class ClsLangMaint
         End Set
     End Property
 
+    Public ReadOnly Property FontCharSet(ByVal i As Integer) As Single
+        Get
+            Return manFontCharSet(i)
+        End Get
+    End Property
+
     Public ReadOnly Property CurrentLangPointer() As Integer
         Get
             Return miCurrentLangPointer

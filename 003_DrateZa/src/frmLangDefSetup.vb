@@ -235,6 +235,7 @@ Public Class frmLangDefSetup
                             txtLangName.Text = .LanguageName(iCount)
                             Me.lblFontNameDisplay.Text = .FontName(iCount)
                             Me.lblFontSizeDisplay.Text = .FontSize(iCount)
+                            Me.lblFontCharSet.Text = .FontCharSet(iCount)
                             Exit For
                         End If
                     Next iCount

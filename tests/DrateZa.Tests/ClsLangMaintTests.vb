@@ -1,4 +1,5 @@
 Imports System.IO
+Imports System.Reflection
 Imports DrateZa
 
 Public Class ClsLangMaintTests
@@ -65,7 +66,20 @@ Public Class ClsLangMaintTests
             oLang.LanguageName = "French"
             oLang.FontName = "Arial"
             oLang.FontSize = 10
+            oLang.FontCharSet = 178
             oLang.SaveLangDefinition(True)
+
+            ' Accepting a renamed language in the setup keeps its character set.
+            Using ofrm As New frmLangDefSetup
+                Dim Field = Function(sName As String) GetType(frmLangDefSetup).GetField("_" & sName, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(ofrm)
+                GetType(frmLangDefSetup).GetProperty("FormIcon", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(ofrm, ofrm)
+                ofrm.Show()
+                CType(Field("cboLanguage"), ComboBox).SelectedIndex = 1
+                ofrm.ActiveControl = CType(Field("txtLangName"), TextBox)
+                CType(Field("txtLangName"), TextBox).Text = ""
+                CType(Field("txtLangName"), TextBox).Text = "French"
+                CType(Field("cmdAccept"), Button).PerformClick()
+            End Using
 
             Dim oRead As New ClsLangMaint
             oRead.LoadLangDefinitions()
@@ -80,6 +94,7 @@ Public Class ClsLangMaintTests
             Assert.Equal("FRE", oSwitched.LanguageID)
             Assert.Equal("Arial", oSwitched.FontName)
             Assert.Equal(10.0F, oSwitched.FontSize)
+            Assert.Equal(178.0F, oSwitched.FontCharSet)
 
             oSwitched.DeleteLanguage()
             Dim oDeleted As New ClsLangMaint
