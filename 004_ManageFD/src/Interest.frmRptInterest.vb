@@ -500,9 +500,11 @@ Public Class frmRptInterest
     ByVal e As System.EventArgs) Handles btnExportData.Click
         Dim sFileName As String
         Dim oExcelClass As cExcelClass
+        Dim oExportTable As DataTable
         Try
             If grdReport.Rows.Count > 0 Then
                 oExcelClass = New cExcelClass()
+                oExportTable = moReportDataTable
                 ' Weekly and monthly maturity modes hide the export button, so they need no file
                 ' name here.
                 If miReportMode = ReportMode_Opt.Interest Then
@@ -520,8 +522,10 @@ Public Class frmRptInterest
                     sFileName = Application.StartupPath & "\PPFDetails.XLS"
                 ElseIf miReportMode = ReportMode_Opt.Reconcile Then
                     sFileName = Application.StartupPath & "\ReconcileDetails.XLS"
-                    moReportDataTable.Columns.Remove("DepositId")
-                    moReportDataTable.Columns.Remove("RowStatus")
+                    ' Reconcile rows stay editable, so their save columns leave only a copy.
+                    oExportTable = moReportDataTable.Copy()
+                    oExportTable.Columns.Remove("DepositId")
+                    oExportTable.Columns.Remove("RowStatus")
                 ElseIf miReportMode = ReportMode_Opt.FDDetails Then
                     sFileName = Application.StartupPath & "\FDDetails.XLS"
                 ElseIf miReportMode = ReportMode_Opt.Interest_And_Maturity Then
@@ -534,7 +538,7 @@ Public Class frmRptInterest
                 Catch
                 End Try
                 moReportDataTable.AcceptChanges()
-                oExcelClass.FastExport(sFileName, moReportDataTable, 0)
+                oExcelClass.FastExport(sFileName, oExportTable, 0)
                 oExcelClass = Nothing
                 MsgBox("Created " & sFileName)
             End If
