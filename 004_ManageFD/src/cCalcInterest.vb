@@ -184,6 +184,8 @@ Public Class cCalcInterest
                         orow("NetInterestAmount") = orow("GrossInterestAmount")
                     End If
                 Next
+                ' The result is the balance's growth over the whole term.
+                lnInterestAmount = Principal_Amount - mnPrincipalAmount
             Else                      '--Monthly Interest
                 ' Whole periods strictly longer than what remains are compounded here. For 12
                 ' months at 3-month compounding this runs three times, and the last 0.25 year is

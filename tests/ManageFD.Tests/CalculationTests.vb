@@ -82,7 +82,7 @@ Public Class CalculationTests
         oRow = NewInterestRow()
         Dim oYearly As cCalcInterest = NewCalculation(12)
         oYearly.DepositYears = 2
-        oYearly.CalculatedInterestAmount(oRow)
+        Assert.Equal(1664.0, oYearly.CalculatedInterestAmount(oRow), 2)
         Assert.Equal(1664.0, CDbl(oRow("GrossInterestAmount")), 2)
 
         oRow = NewInterestRow()
