@@ -148,6 +148,7 @@ Public Class cCalcInterest
             ' Simple interest over the whole term, for example 10000 * 0.08 * 1.5 = 1200.
             If mnCompoundAfterMonths = 0 Then '--Quarterly Interest
                 lnInterestAmount = mnPrincipalAmount * mnAnnualInterestRate * Deposit_year
+                Principal_Amount = Principal_Amount + lnInterestAmount
 
                 orow("GrossInterestAmount") = lnInterestAmount
 

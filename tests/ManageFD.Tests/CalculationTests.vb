@@ -78,6 +78,11 @@ Public Class CalculationTests
         oPayable.DepositMonths = 6
         Assert.Equal(1200.0, oPayable.CalculatedInterestAmount(oRow), 6)
         Assert.Equal(1200.0, CDbl(oRow("NetInterestAmount")), 6)
+        oRow = NewInterestRow()
+        oPayable = NewCalculation(0)
+        oPayable.DepositYears = 1
+        oPayable.IsRecurring = "Yes"
+        Assert.Equal(800.0, oPayable.CalculatedInterestAmount(oRow), 6)
 
         oRow = NewInterestRow()
         Dim oYearly As cCalcInterest = NewCalculation(12)
