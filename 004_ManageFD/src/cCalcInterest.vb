@@ -325,7 +325,7 @@ Public Class cCalcInterest
                             lnMonthlyInt = mGlobal.Round_Amount(lnMonthlyInt, 1)
                             lnInterestAmount = lnInterestAmount + lnMonthlyInt
                             If msIsTDSDeducted = "Yes" Then
-                                lnTDSAmount = lnMonthlyInt * tmplnInterestRate / 100 / 12 * mnCompoundAfterMonths
+                                lnTDSAmount = lnMonthlyInt * tmplnInterestRate / 100
                                 orow("TDSAmount") = moGlobalGen.CSng1(orow("TDSAmount")) + lnTDSAmount
                                 orow("GrossInterestAmount") = moGlobalGen.CSng1(orow("GrossInterestAmount")) + lnMonthlyInt
                                 orow("TDSRate") = tmplnInterestRate
