@@ -692,8 +692,10 @@ Public Class cExcelClass
                         ShowExcel()
                     End If
                 ElseIf uExportOption = EnumExcelExportOptions.SaveOnly Then
-                    ' SaveOnly ends the interop session right after saving, so further worksheet
-                    ' calls need a new InitExcel.
+                    ' SaveOnly closes the workbook, quits the application and ends the interop
+                    ' session right after saving, so further worksheet calls need a new InitExcel.
+                    moWorkBook.Close(False)
+                    moExcelApp.Quit()
                     EndExcel()
                 End If
             End If

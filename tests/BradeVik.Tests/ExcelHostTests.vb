@@ -43,8 +43,12 @@ Public Class ExcelHostTests
                 ds.Tables.Add(NewTable("Second", "Gamma"))
                 Dim oExcel As New cExcelClass
                 oExcel.ExcelExportPath = sFile
+                Assert.True(oExcel.InitExcel())
+                Dim oApplication As Object = oExcel.ExcelObject
                 Assert.True(oExcel.SendDataToExcel(ds, 5, 1, cExcelClass.EnumExcelExportOptions.SaveOnly, True), oExcel.ErrorMessage)
                 Assert.True(File.Exists(sFile))
+                ' Saving only leaves no workbook open in the application.
+                Assert.Empty(CType(oApplication.Workbooks, IEnumerable).Cast(Of Object)())
 
                 Dim dsRead As New DataSet
                 Assert.True(New cExcelClass().FastImport(sFile, dsRead, 1, 5, 12, 1, 2))
