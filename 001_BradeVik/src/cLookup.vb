@@ -322,11 +322,14 @@ Public Class cLookup
                 End If
             End If
 
-            If oLookup IsNot Nothing Then oLookup.Dispose()
+            ' The form is released once shown, so each cLookup instance shows the dialog once. A
+            ' later ShowLookup call ends in the Catch below and returns False. A refused call keeps
+            ' the form, so the caller can correct the settings and call again.
+            If ShowLookup Then
+                If oLookup IsNot Nothing Then oLookup.Dispose()
+                moFrmLookup = Nothing
+            End If
             oLookup = Nothing
-            ' The form is released here, so each cLookup instance shows the dialog once. A later
-            ' ShowLookup call ends in the Catch below and returns False.
-            moFrmLookup = Nothing
         Catch Exp As Exception
             msErrorMsg = "An exception has occurred."
             ' The log hint is added only when cException is set to write a log.

@@ -115,6 +115,11 @@ Public Class LookupTests
                 Dim oLookup As New cLookup With {.DataSet = NewDataSet()}
                 Assert.False(oLookup.ShowLookup())
                 Assert.Equal("Lookup caption must not be empty.", oLookup.ErrorMsg)
+                ' Corrected, the same lookup opens.
+                oLookup.Caption = "Items"
+                Dim oDriver As New FormDriver(Of frmLookup)(Sub(frm) frm.Close())
+                Assert.True(oLookup.ShowLookup(), oLookup.ErrorMsg)
+                Assert.True(oDriver.Shown)
             End Sub)
     End Sub
 
