@@ -204,17 +204,19 @@ Public Class cLookup
     End Property
 
     ''' <summary>
-    ''' The index must lie between 0 and miHiddenColIndex, and other indexes are ignored. Each
-    ''' accepted assignment grows the array by one, even when it overwrites an existing entry, so
-    ''' the last slot is always an empty spare. For example, setting 0 and then 1 leaves
-    ''' miHiddenColIndex at 2 and the array length at 3.
+    ''' The index must lie between 0 and miHiddenColIndex, and other indexes are ignored. An
+    ''' assignment to the spare slot grows the array by one, and one to an existing entry
+    ''' overwrites it, so the last slot is always an empty spare. For example, setting 0 and then
+    ''' 1 leaves miHiddenColIndex at 2 and the array length at 3.
     ''' </summary>
     Default Public WriteOnly Property HiddenColumnName(ByVal iHiddenColIndex As Integer) As String
         Set(ByVal Value As String)
             If ValidateIndex(iHiddenColIndex) Then
                 msHidddenColumnName(iHiddenColIndex) = Value.Trim
-                miHiddenColIndex += 1
-                ReDim Preserve msHidddenColumnName(miHiddenColIndex)
+                If iHiddenColIndex = miHiddenColIndex Then
+                    miHiddenColIndex += 1
+                    ReDim Preserve msHidddenColumnName(miHiddenColIndex)
+                End If
             End If
         End Set
     End Property

@@ -115,8 +115,10 @@ Public Class LookupTests
                 Dim oLookup As New cLookup With {.DataSet = NewDataSet()}
                 Assert.False(oLookup.ShowLookup())
                 Assert.Equal("Lookup caption must not be empty.", oLookup.ErrorMsg)
-                ' Corrected, the same lookup opens.
+                ' Corrected, the same lookup opens, also with a hidden column set twice.
                 oLookup.Caption = "Items"
+                oLookup(0) = "Secret"
+                oLookup(0) = "Secret"
                 Dim oDriver As New FormDriver(Of frmLookup)(Sub(frm) frm.Close())
                 Assert.True(oLookup.ShowLookup(), oLookup.ErrorMsg)
                 Assert.True(oDriver.Shown)
