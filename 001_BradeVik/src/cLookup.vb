@@ -265,11 +265,11 @@ Public Class cLookup
             End If
 
             If mbShowComboBox Then
-                oLookup.SaveMenu = False
-                oLookup.FilterMenu = False
-                oLookup.ArchiveMenu = False
-                oLookup.HelpMenu = False
-                oLookup.AllowMultiSelect = False
+                mbSaveMenu = False
+                mbFilterMenu = False
+                mbArchiveMenu = False
+                mbHelpMenu = False
+                mbAllowMultiSelect = False
             End If
 
             If ShowLookup Then
