@@ -849,7 +849,10 @@ Public Class frmLookup
                         ' until the user picks an entry.
                         If miComboBox_SetDefaultLookupIndex < 0 Or miComboBox_SetDefaultLookupIndex >= cmbLookup.Items.Count Then
                         Else
+                            ' The handler stays off while the index is set, so the entry loads once.
+                            RemoveHandler cmbLookup.SelectedIndexChanged, AddressOf cmbLookup_SelectedIndexChanged
                             cmbLookup.SelectedIndex = miComboBox_SetDefaultLookupIndex
+                            AddHandler cmbLookup.SelectedIndexChanged, AddressOf cmbLookup_SelectedIndexChanged
                             RaiseEvent IndexChanged(cmbLookup.SelectedIndex, cmbLookup.Text)
                             SetLookup()
                         End If

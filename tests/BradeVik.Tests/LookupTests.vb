@@ -109,6 +109,37 @@ Public Class LookupTests
     End Sub
 
     <Fact>
+    Public Sub ComboLookupLoadsItsDefaultEntryOnce()
+        UiThread.Run(
+            Sub()
+                Dim oLookup As New cLookup With {.Caption = "Lists", .ShowComboBox = True, .ComboBox_SetDefaultLookup = True, .ComboBox_SetDefaultLookupIndex = 0}
+                oLookup.LookupComboBox.Items.Add("Items")
+                oLookup.LookupComboBox.Items.Add("More items")
+                Dim iRaised As Integer
+                AddHandler oLookup.GetChangedIndex,
+                    Sub(iIndex, sText)
+                        iRaised += 1
+                        oLookup.Caption = sText
+                        oLookup.DataSet = NewDataSet()
+                    End Sub
+                Dim iRows As Integer
+                Dim iRaisedOnLoad As Integer
+                Dim oDriver As New FormDriver(Of frmLookup)(
+                    Sub(frm)
+                        iRows = frm.grdLookup.Rows.Cast(Of DataGridViewRow)().Count(Function(r) Not r.IsNewRow)
+                        iRaisedOnLoad = iRaised
+                        ' The user's pick still loads its entry.
+                        frm.cmbLookup.SelectedIndex = 1
+                    End Sub)
+                Assert.True(oLookup.ShowLookup(), oLookup.ErrorMsg)
+                Assert.True(oDriver.Shown)
+                Assert.Equal(1, iRaisedOnLoad)
+                Assert.Equal(3, iRows)
+                Assert.Equal(2, iRaised)
+            End Sub)
+    End Sub
+
+    <Fact>
     Public Sub LookupWithoutCaptionIsRefused()
         UiThread.Run(
             Sub()
