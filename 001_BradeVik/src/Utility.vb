@@ -174,7 +174,8 @@ Public Class cGlobalGen
         ' Tooltips are cleared for all controls on the form
 
         Dim aControl As Control
-        Dim oToolTip As New ToolTip
+        Dim oToolTip As ToolTip
+        Dim oField As Reflection.FieldInfo
 
         Try
 
@@ -183,7 +184,11 @@ Public Class cGlobalGen
             ' boxes keep their text.
             For Each aControl In currform.Controls
                 aControl.Text = ""
-                oToolTip.SetToolTip(aControl, "")
+                ' The tips are held by the form's own ToolTip components.
+                For Each oField In currform.GetType().GetFields(Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic)
+                    oToolTip = TryCast(oField.GetValue(currform), ToolTip)
+                    If oToolTip IsNot Nothing Then oToolTip.SetToolTip(aControl, "")
+                Next
             Next
 
 
