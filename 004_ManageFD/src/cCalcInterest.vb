@@ -165,11 +165,11 @@ Public Class cCalcInterest
                 End If
 
             ElseIf mnCompoundAfterMonths = 12 Then '--Yearly Interest
-                ' The counter is a Double compared against the term, so only whole years run. A
-                ' term of 2.5 runs twice, and a term under 1 runs none and writes nothing.
-                For i As Double = 1 To Deposit_year
+                ' A part year left at the end earns its part of a year's interest, so a term of
+                ' 2.5 runs three times, the last for half a year.
+                For i As Double = 1 To Math.Ceiling(Deposit_year)
                     ' Compounds on the running balance: 10000 at 8% gives 800, then 864.
-                    lnInterestAmount = Principal_Amount * mnAnnualInterestRate
+                    lnInterestAmount = Principal_Amount * mnAnnualInterestRate * Math.Min(1, Deposit_year - i + 1)
                     Principal_Amount = Principal_Amount + lnInterestAmount
                     orow("GrossInterestAmount") = lnInterestAmount + moGlobalGen.CSng1(orow("GrossInterestAmount"))
                     If msIsTDSDeducted = "Yes" Then

@@ -89,6 +89,10 @@ Public Class CalculationTests
         oYearly.DepositYears = 2
         Assert.Equal(1664.0, oYearly.CalculatedInterestAmount(oRow), 2)
         Assert.Equal(1664.0, CDbl(oRow("GrossInterestAmount")), 2)
+        oRow = NewInterestRow()
+        oYearly = NewCalculation(12)
+        oYearly.DepositMonths = 18
+        Assert.Equal(1232.0, oYearly.CalculatedInterestAmount(oRow), 2)
 
         oRow = NewInterestRow()
         Dim oRecurring As cCalcInterest = NewCalculation(3)
