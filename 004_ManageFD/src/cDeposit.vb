@@ -1570,7 +1570,7 @@ Public Class cDeposit
         Try
 
             If miNoOfDays > 0 Or miNoOfMonths > 0 Or mnNoOfYears > 0 Then
-                mdtCalc_DepositEndDate = mdtDepositStartDate.AddYears(CInt(mnNoOfYears))
+                mdtCalc_DepositEndDate = mdtDepositStartDate.AddYears(Int(mnNoOfYears)).AddDays(Math.Round((mnNoOfYears - Int(mnNoOfYears)) * 365))
                 mdtCalc_DepositEndDate = mdtCalc_DepositEndDate.AddMonths(miNoOfMonths)
                 mdtCalc_DepositEndDate = mdtCalc_DepositEndDate.AddDays(miNoOfDays)
                 nNumberofDays = mdtCalc_DepositEndDate.ToOADate() - mdtDepositStartDate.ToOADate
@@ -1581,7 +1581,7 @@ Public Class cDeposit
                 mdtCalc_DepositEndDate = mdtDepositEndDate
 
                 nNumberofDays = mdtCalc_DepositEndDate.ToOADate() - mdtDepositStartDate.ToOADate
-                nTotalYears = nNumberofDays / 366
+                nTotalYears = nNumberofDays / 365
                 nTotalMonths = nTotalYears / 12
             End If
 

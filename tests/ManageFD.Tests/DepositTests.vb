@@ -44,6 +44,21 @@ Public Class DepositTests
         Assert.Equal(CDbl(oRow("GrossInterestAmount")), CDbl(oRow("NetInterestAmount")), 2)
     End Sub
 
+    <Fact>
+    Public Sub CumulativeTermByEndDateOrFractionalYears()
+        Dim oDeposit As cDeposit = NewDeposit("C", 0)
+        oDeposit.DepositEndDate = New Date(2025, 4, 15)
+        oDeposit.AutoCalcIntPayableDates = "A"
+        oDeposit.MakeInterestEntries()
+        Assert.InRange(CDbl(oDeposit.InterestEntries_DataTable.Rows(0)("GrossInterestAmount")), 1254.0, 1256.0)
+
+        oDeposit = NewDeposit("C", 0)
+        oDeposit.DepositYears = 1.5
+        oDeposit.AutoCalcIntPayableDates = "A"
+        oDeposit.MakeInterestEntries()
+        Assert.Equal(New Date(2025, 10, 14), oDeposit.InterestEntries_DataTable.Rows(0)("InterestDate"))
+    End Sub
+
     Private Shared Function FieldOf(ByVal oForm As Form, ByVal sName As String) As FieldInfo
         Return oForm.GetType().GetField(sName, BindingFlags.NonPublic Or BindingFlags.Instance)
     End Function
