@@ -766,16 +766,16 @@ Public Class cDeposit
 
             If mdtFromDateToGet.ToOADate <> 0 Then
                 sFromSQL = " WHERE " & _
-                                 "DepositStartDate >= #" & mdtFromDateToGet.Date & "#"
+                                 "DepositStartDate >= " & GetSQLDate(mdtFromDateToGet.Date)
             End If
 
             If mdtToDateToGet.ToOADate <> 0 Then
                 If sFromSQL.Trim = "" Then
                     sFromSQL = " WHERE " & _
-                                    "DepositEndDate <= #" & mdtToDateToGet.Date & "#"
+                                    "DepositEndDate <= " & GetSQLDate(mdtToDateToGet.Date)
                 Else
                     sFromSQL = sFromSQL & " AND " & _
-                                    "DepositEndDate <= #" & mdtToDateToGet.Date & "#"
+                                    "DepositEndDate <= " & GetSQLDate(mdtToDateToGet.Date)
                 End If
             End If
 
@@ -1101,16 +1101,16 @@ Public Class cDeposit
 
             If mdtFromDateToGet.ToOADate <> 0 Then
                 sFromSQL = " WHERE " & _
-                                 "InterestDate >= #" & mdtFromDateToGet.Date & "#"
+                                 "InterestDate >= " & GetSQLDate(mdtFromDateToGet.Date)
             End If
 
             If mdtToDateToGet.ToOADate <> 0 Then
                 If sFromSQL.Trim = "" Then
                     sFromSQL = " WHERE " & _
-                                    "InterestDate <= #" & mdtToDateToGet.Date & "#"
+                                    "InterestDate <= " & GetSQLDate(mdtToDateToGet.Date)
                 Else
                     sFromSQL = sFromSQL & " AND " & _
-                                    "InterestDate <= #" & mdtToDateToGet.Date & "#"
+                                    "InterestDate <= " & GetSQLDate(mdtToDateToGet.Date)
                 End If
             End If
 
@@ -1238,16 +1238,16 @@ Public Class cDeposit
 
             If mdtFromDateToGet.ToOADate <> 0 Then
                 sFromSQL = " WHERE " & _
-                                 "DepositEndDate >= #" & mdtFromDateToGet.Date & "#"
+                                 "DepositEndDate >= " & GetSQLDate(mdtFromDateToGet.Date)
             End If
 
             If mdtToDateToGet.ToOADate <> 0 Then
                 If sFromSQL.Trim = "" Then
                     sFromSQL = " WHERE " & _
-                                    "DepositEndDate <= #" & mdtToDateToGet.Date & "#"
+                                    "DepositEndDate <= " & GetSQLDate(mdtToDateToGet.Date)
                 Else
                     sFromSQL = sFromSQL & " AND " & _
-                                    "DepositEndDate <= #" & mdtToDateToGet.Date & "#"
+                                    "DepositEndDate <= " & GetSQLDate(mdtToDateToGet.Date)
                 End If
             End If
 
@@ -1865,7 +1865,7 @@ Public Class cDeposit
                 Else
                     For Each orowresult In oDepositInterest_DataTable.Rows
 
-                        sCriteria = "InterestDate = #" & orowresult("InterestDate") & "#"
+                        sCriteria = "InterestDate = " & GetSQLDate(orowresult("InterestDate"))
                         osvr_rows = mtblInterestEntries.Select(sCriteria)
                         If Not osvr_rows Is Nothing AndAlso osvr_rows.Length > 0 Then
                             orowresult("GrossInterestAmount") = osvr_rows(0).Item("GrossInterestAmount")
@@ -1922,7 +1922,7 @@ Public Class cDeposit
             sSQLDeleteIntEntries = "UPDATE  trn_deposit_intdetails "
             sSQLDeleteIntEntries = sSQLDeleteIntEntries & " SET IntReconcileDate =Null, intreconcileamt = null,ChequeNo=null,WarrantNo=null"
             sSQLDeleteIntEntries = sSQLDeleteIntEntries & " WHERE DepositId = " & lDepositId
-            sSQLDeleteIntEntries = sSQLDeleteIntEntries & " AND  InterestDate = #" & dtIntDate & "#"
+            sSQLDeleteIntEntries = sSQLDeleteIntEntries & " AND  InterestDate = " & GetSQLDate(dtIntDate)
 
             Try
                 ocDatabase.ExecuteQuery(BradeVik.mCommonGlobals.CommandType.ExecuteNonQuery, sSQLDeleteIntEntries)
@@ -1961,7 +1961,7 @@ Public Class cDeposit
 
             sLoadSQL = "SELECT * FROM trn_deposit_intdetails WHERE DepositId = " & _
                                  lDepositId
-            sLoadSQL = sLoadSQL & " AND  InterestDate = #" & dtIntDate & "#"
+            sLoadSQL = sLoadSQL & " AND  InterestDate = " & GetSQLDate(dtIntDate)
             Try
                 oDepositInterest_DataTable = ocDatabase.GetDataTableUsingDataReader(sLoadSQL, "DepositIntDataTable")
 
@@ -2301,7 +2301,7 @@ Public Class cDeposit
         If (ocDatabase.OpenConnection() = True) Then
             sSQLDeleteIntEntries = "DELETE FROM trn_deposit_intdetails WHERE DepositId = " & _
                                                  mlDepositId
-            sSQLDeleteIntEntries = sSQLDeleteIntEntries & " AND InterestDate >= #" & dtClosureDate & "#"
+            sSQLDeleteIntEntries = sSQLDeleteIntEntries & " AND InterestDate >= " & GetSQLDate(dtClosureDate)
             bOpenDbConnection = True
 
             Try

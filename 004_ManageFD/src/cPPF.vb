@@ -132,13 +132,13 @@ Public Class cPPF
                 lsql = "SELECT mst_depositors.DepositorName,trn_ppf.*,PPFOpeningBalance,PPFOpeningBalDate " _
                 & " FROM trn_ppf, mst_depositors WHERE trn_ppf.depositorid = mst_depositors.depositorid "
                 If mdtPPFStartDateToget.ToOADate <> 0 Then
-                    lsql = lsql & " AND TransDate >= #" & mdtPPFStartDateToget & "#"
+                    lsql = lsql & " AND TransDate >= " & GetSQLDate(mdtPPFStartDateToget)
                 End If
                 If miDepositorToGet > 0 Then
                     lsql = lsql & " AND trn_ppf.DepositorId = " & miDepositorToGet
                 End If
                 If mdtPPFEndDateToget.ToOADate <> 0 Then
-                    lsql = lsql & " AND TransDate <= #" & mdtPPFEndDateToget & "#"
+                    lsql = lsql & " AND TransDate <= " & GetSQLDate(mdtPPFEndDateToget)
                 End If
                 If msDepositorsToGet <> "" Then
                     lsql = lsql & " AND DepositorName IN (" & msDepositorsToGet & ")"
@@ -277,8 +277,8 @@ Public Class cPPF
 
         Try
             Dim lsql As String = "SELECT * FROM trn_ppf WHERE TransType <> " & moGlobalGen.QuotedString("I", False)
-            lsql = lsql & " AND TransDate  <= #" & dtIntCalcDate & "#"
-            lsql = lsql & " AND TransDate  > #" & dtIntCalcDate.AddYears(-1) & "#"
+            lsql = lsql & " AND TransDate  <= " & GetSQLDate(dtIntCalcDate)
+            lsql = lsql & " AND TransDate  > " & GetSQLDate(dtIntCalcDate.AddYears(-1))
             lsql = lsql & " AND DepositorId = " & miDepositorToGet
             lsql = lsql & " ORDER BY TransDate "
 
@@ -380,7 +380,7 @@ Public Class cPPF
         Dim lsql As String
         Dim nIntRate As Double = 0
 
-        lsql = "SELECT TOP 1 * FROM mst_ppfrate WHERE EffectiveFromDate <= # " & dtEffectiveOnDate & "#"
+        lsql = "SELECT TOP 1 * FROM mst_ppfrate WHERE EffectiveFromDate <= " & GetSQLDate(dtEffectiveOnDate)
         lsql = lsql & " ORDER BY EffectiveFromDate DESC"
 
         InitializaDatabase(oDatabase)
@@ -414,7 +414,7 @@ Public Class cPPF
         Try
 
             Dim lsql As String = "DELETE FROM trn_ppf WHERE TransType =" & moGlobalGen.QuotedString("I", False)
-            lsql = lsql & " AND TransDate >= #" & dtTransDate & "#"
+            lsql = lsql & " AND TransDate >= " & GetSQLDate(dtTransDate)
             lsql = lsql & " AND DepositorId = " & miDepositorToGet
 
             InitializaDatabase(oDatabase)
@@ -462,7 +462,7 @@ Public Class cPPF
             Dim dtOPBalDate As Date = New Date(dtIntCalcDate.Year - 1, 3, 31)
 
             Dim lsql As String = "SELECT * FROM trn_ppf WHERE TransType = " & moGlobalGen.QuotedString("I", False)
-            lsql = lsql & " AND TransDate  <= #" & dtOPBalDate & "#"
+            lsql = lsql & " AND TransDate  <= " & GetSQLDate(dtOPBalDate)
             lsql = lsql & " AND DepositorId = " & miDepositorToGet
             lsql = lsql & " ORDER BY TransDate DESC"
 

@@ -185,6 +185,11 @@ Public Module mGlobal
 
 #Region " Amounts and dates "
 
+    ''' <summary>dtDate as an Access date literal, read the same whatever the regional date format.</summary>
+    Public Function GetSQLDate(ByVal dtDate As Date) As String
+        Return "#" & dtDate.ToString("yyyy-MM-dd HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "#"
+    End Function
+
     ''' <summary>
     ''' 0 no rounding, 1 ignore decimals, 2 nearest 5 paise, 3 nearest 50 paise, 4 nearest 10
     ''' rupees, 5 nearest 5 rupees; halves go up. Any other mode leaves the amount as it is.
