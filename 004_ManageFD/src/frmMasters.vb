@@ -134,7 +134,7 @@ Public Class frmMasters
                         ElseIf grdMasters.CurrentCell.ColumnIndex = miGrdCol_Agent_Phone Then
                             sender.MaxLength = 12
                         ElseIf grdMasters.CurrentCell.ColumnIndex = miGrdCol_Agent_Email Then
-                            sender.MaxLength = 10
+                            sender.MaxLength = 120
                         ElseIf grdMasters.CurrentCell.ColumnIndex = miGrdCol_Agent_Code Then
                             sender.MaxLength = 20
                         End If

@@ -44,7 +44,7 @@ CREATE TABLE mst_agent (
     AgentName TEXT(40),
     AgentAddress TEXT(40),
     AgentPhone TEXT(12),
-    AgentEmail TEXT(10),
+    AgentEmail TEXT(120),
     AgentCode TEXT(20)
 );
 
