@@ -1110,10 +1110,9 @@ Public Class cExcelClass
             Dim strConn As String
             Dim arrSheets() As String, iCount As Integer
 
-            bStatus = True
             If File.Exists(sFileNameWithPath) Then
                 ' The comparison is case-sensitive. Only the exact ".xls" extension is read; any
-                ' other file leaves oDataset as it was.
+                ' other file leaves oDataset as it was and returns False.
                 If Path.GetExtension(sFileNameWithPath) = ".xls" Then
                     strConn = ""
                     strConn = "Provider=Microsoft.Jet.Oledb.4.0;Data Source='" & sFileNameWithPath & "'; " & "Extended Properties=Excel 8.0;"
@@ -1152,6 +1151,7 @@ Public Class cExcelClass
                             oDataset = New DataSet
                             oda.Fill(oDataset, "XLDATA")
                             cn.Close()
+                            bStatus = True
                         End If
                     End If
                 End If

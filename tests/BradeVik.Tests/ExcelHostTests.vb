@@ -52,6 +52,8 @@ Public Class ExcelHostTests
 
                 Dim dsRead As New DataSet
                 Assert.True(New cExcelClass().FastImport(sFile, dsRead, 1, 5, 12, 1, 2))
+                ' A file that is not there reads nothing and says so.
+                Assert.False(New cExcelClass().FastImportUsingOledb(sFile & ".missing.xls", dsRead))
                 Dim asNames As New List(Of String)
                 For Each oRow As DataRow In dsRead.Tables(0).Rows
                     asNames.Add("" & oRow(1))
