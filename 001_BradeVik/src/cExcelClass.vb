@@ -1625,15 +1625,15 @@ Public Class cExcelClass
         End Set
     End Property
 
-    Public ReadOnly Property XlsApp() As Windows.Forms.Application
+    Public ReadOnly Property XlsApp() As Excel.Application
         Get
-            Return CType(CObj(moExcelApp), Windows.Forms.Application)
+            Return moExcelApp
         End Get
     End Property
 
-    Public ReadOnly Property XlsWorkbook() As Windows.Forms.Application
+    Public ReadOnly Property XlsWorkbook() As Excel.Workbook
         Get
-            Return CType(CObj(moWorkBook), Windows.Forms.Application)
+            Return moWorkBook
         End Get
     End Property
 

@@ -20,6 +20,8 @@ Public Class ExcelHostTests
             Sub()
                 Dim oExcel As New cExcelClass
                 Assert.True(oExcel.InitExcel())
+                Assert.False(oExcel.XlsApp.DisplayAlerts)
+                Assert.Same(oExcel.ExcelWorksheet, oExcel.XlsWorkbook.Worksheets(1))
                 oExcel.PutValueInCell(1, 1, 10)
                 oExcel.PutValueInCell(1, 2, 20)
                 oExcel.PutValueInCell(2, 1, 30)
