@@ -1185,9 +1185,9 @@ Public Class frmLangMaint
         Dim iRetValue As Integer
 
         Try
-            ' With nothing pending, the form closes without committing the current row or
-            ' prompting.
-            If mbSaveFile Then
+            ' With nothing pending, or no file open, the form closes without committing the
+            ' current row or prompting.
+            If mbSaveFile Or grdLanguage.CurrentCell Is Nothing Then
                 Call On_FormClosing()
                 Exit Sub
             End If

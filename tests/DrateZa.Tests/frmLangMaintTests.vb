@@ -43,8 +43,8 @@ Public Class frmLangMaintTests
         GetType(frmLangMaint).GetMethod("ReadFile", Flags).Invoke(ofrm, New Object() {sProgramId, sLangId, sPath, bNewFile})
     End Sub
 
-    ''' <summary>Answers every dialog that the form shows meanwhile with Yes, or with Open for a file dialog on sOpenFile.</summary>
-    Private Shared Function AnswerDialogs(ByVal ofrm As frmLangMaint, ByVal sOpenFile As String) As Timer
+    ''' <summary>Answers every dialog that the form shows meanwhile with Yes, or with Open for a file dialog on sOpenFile, and lists their texts in oShown.</summary>
+    Private Shared Function AnswerDialogs(ByVal ofrm As frmLangMaint, ByVal sOpenFile As String, Optional ByVal oShown As List(Of String) = Nothing) As Timer
         Dim oTimer As New Timer With {.Interval = 50}
         AddHandler oTimer.Tick,
             Sub()
@@ -52,6 +52,7 @@ Public Class frmLangMaintTests
                     If oDialog IsNot ofrm AndAlso oDialog.Visible Then
                         FieldOf(Of OpenFileDialog)(ofrm, "_OpenFileDialog1").FileName = sOpenFile
                         oDialog.DialogResult = DialogResult.Yes
+                        If oShown IsNot Nothing Then oShown.Add(oDialog.Text)
                         Exit For
                     End If
                 Next
@@ -143,6 +144,19 @@ Public Class frmLangMaintTests
         Assert.Equal("ENG 4", oRead.GetLanguageString("4"))
         Assert.Equal("ENG 6", oRead.GetLanguageString("6"))
         Assert.Equal("", oRead.GetLanguageString("7"))
+    End Sub
+
+    <Fact>
+    Public Sub ClosingBeforeAnyFileIsOpenedShowsNoError()
+        Dim oShown As New List(Of String)
+        Using ofrm As New frmLangMaint
+            ofrm.Show()
+            FieldOf(Of cException)(ofrm, "moException").ShowMessage = True
+            Using oTimer As Timer = AnswerDialogs(ofrm, "", oShown)
+                ofrm.Close()
+            End Using
+        End Using
+        Assert.Empty(oShown)
     End Sub
 
     <Fact>
