@@ -114,6 +114,7 @@ Public Class frmLangMaint
         Dim sPath As String
         Dim sLangId As String
         Dim sProgramId As String
+        Dim objOpenLangMaint As ClsLangMaint = mobjLangMaint
 
         Try
             OpenFileDialog1.Filter = "Language files (*.lng)|*.lng"
@@ -159,6 +160,9 @@ Public Class frmLangMaint
 
         Catch ex As Exception
             Me.moException.HandleException(ex)
+        Finally
+            ' The conversion had its own object; the grid stays bound to the file that was open.
+            mobjLangMaint = objOpenLangMaint
         End Try
     End Sub
 

@@ -133,6 +133,12 @@ Public Class frmLangMaintTests
             Dim dt As DataTable = FieldOf(Of DataGridView)(ofrm, "_grdLanguage").DataSource
             Assert.Equal({1, 2, 3, 4, 5, 6, 7}, dt.Rows.Cast(Of DataRow)().Select(Function(r) CInt(r("Id"))))
             Assert.Equal("FRE 7", dt.Rows(6)("Compare Message"))
+            ' Converting another file leaves the open file's edits to its own save.
+            File.WriteAllLines(Path.Combine(sPath, "APPGER.lng"), File.ReadAllLines(Path.Combine(sPath, "APPFRE.lang")).Skip(1))
+            Using oTimer As Timer = AnswerDialogs(ofrm, Path.Combine(sPath, "APPGER.lng"))
+                FieldOf(Of ToolStripMenuItem)(ofrm, "_ConverLangFileToolStripMenuItem").PerformClick()
+            End Using
+            Assert.Equal("FRE 7", Reload(sPath, "APP", "GER").GetLanguageString("7"))
             dt.Rows(5)("Message") = "ENG 6"
             GetType(frmLangMaint).GetMethod("SaveLangFile", Flags).Invoke(ofrm, Nothing)
             ofrm.Hide()
